@@ -1,0 +1,13 @@
+Imports System.Threading
+Imports NETXP.Library
+Imports NETXP.Components
+Imports Microsoft.Win32
+
+Partial Public Class ConfigWindow
+    Inherits ThreadMarshalForm
+
+#Region " Windows Form Designer generated code "
+
+#End Region
+
+End Class
