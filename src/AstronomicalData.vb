@@ -222,6 +222,20 @@ End Class
     End Function
 
     ''' <summary>
+    ''' The begin time held for day's date, moved by the zone difference nightTime applies.
+    ''' </summary>
+    Public Function rises(ByVal day As DateTime) As DateTime
+        Return data(day.Year - startYear, day.Month - 1, day.Day - 1)._begin.AddHours(getTimeZone() - _timeZone)
+    End Function
+
+    ''' <summary>
+    ''' The end time held for day's date, moved like rises.
+    ''' </summary>
+    Public Function sets(ByVal day As DateTime) As DateTime
+        Return data(day.Year - startYear, day.Month - 1, day.Day - 1)._end.AddHours(getTimeZone() - _timeZone)
+    End Function
+
+    ''' <summary>
     ''' Matches on name and state only. state was stored upper-cased.
     ''' </summary>
     Public Function rightAstData(ByVal city As CityClass) As Boolean

@@ -6,8 +6,6 @@ Imports System.IO
 Partial Public Class ConfigWindow
     Inherits ThreadMarshalForm
 #Region " Class variable public/complex acccessors "
-    Private WithEvents dlLink As NETXP.Controls.TaskPane.XPLink
-    Private WithEvents infoLink As NETXP.Controls.TaskPane.XPLink
 
 #End Region
 #Region " Class variables "

@@ -53,7 +53,7 @@ End Class
 <Serializable()> Public Class SongCollection
     Public songs As ObjCollection
 
-    Private rand As Random
+    <NonSerialized()> Private rand As Random
     Private played As ObjCollection
 
     Public Sub New()

@@ -7,6 +7,11 @@ Public MustInherit Partial Class CityValidateClass
     Protected configWin As ConfigWindow
     Dim barVisible As Boolean
 
+    Public Sub New(ByVal threadName As String, ByRef configW As ConfigWindow)
+        MyBase.New(threadName, configW)
+        configWin = configW
+    End Sub
+
     ''' <summary>
     ''' Cities are checked in order, and the first failure stops the run. Only "Regional",
     ''' "Observation" and "Travel" trigger any checks; any other value still steps the bar and
@@ -16,7 +21,7 @@ Public MustInherit Partial Class CityValidateClass
         Dim i As Integer
 
         Dim array(1) As Object
-        array(0) = "statusupdate"
+        array(0) = "statusmsg"
 
         array(1) = "Verifying " + cityN + " cities, please wait..."
         Me.invokeMethod(array)

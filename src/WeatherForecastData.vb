@@ -1,5 +1,11 @@
 Imports System.Text.RegularExpressions
 
+Public Class ForecastException : Inherits System.ApplicationException
+    Public Sub New(ByVal msg As String)
+        MyBase.New(msg)
+    End Sub
+End Class
+
 'A class which holds all the forecast data for a particular geographic NWS forecast zone in a parsed
 'format.  Forecast data for only one zone can be held in a instantiated object.
 <Serializable()> _

@@ -1,5 +1,11 @@
 Imports System.Text.RegularExpressions
 
+Public Class InvalidStationException : Inherits System.ApplicationException
+    Public Sub New(ByVal station As String)
+        MyBase.New("Invalid station ID: " & station)
+    End Sub
+End Class
+
 <Serializable()> _
 Public Class WeatherReport
     Implements ICloneable

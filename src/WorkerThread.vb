@@ -44,6 +44,22 @@ Partial Public MustInherit Class WorkerThread
         End Get
     End Property
 
+    ''' <summary>
+    ''' The thread's entry point: runs the work, then reports "done". An exception from the work
+    ''' goes back to the form's UI thread through raiseException.
+    ''' </summary>
+    Private Sub start()
+        Try
+            beginwork()
+        Catch ex As System.Threading.ThreadAbortException
+            Exit Sub
+        Catch ex As Exception
+            callingForm.BeginInvoke(New ThreadMarshalForm.raiseExceptionDel(AddressOf callingForm.raiseException), New Object() {ex})
+            Exit Sub
+        End Try
+        threadDone()
+    End Sub
+
     Private Sub threadDone()
         invokeMethod(New Object() {"done"})
     End Sub
