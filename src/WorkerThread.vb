@@ -54,10 +54,23 @@ Partial Public MustInherit Class WorkerThread
         Catch ex As System.Threading.ThreadAbortException
             Exit Sub
         Catch ex As Exception
-            callingForm.BeginInvoke(New ThreadMarshalForm.raiseExceptionDel(AddressOf callingForm.raiseException), New Object() {ex})
+            callingForm.BeginInvoke(New ThreadMarshalForm.raiseExceptionDel(AddressOf raiseOnForm), New Object() {ex})
             Exit Sub
         End Try
         threadDone()
+    End Sub
+
+    ''' <summary>
+    ''' Runs on the form's UI thread. The exception rethrown by raiseException goes to the
+    ''' application's ThreadException handler, as the Windows message loop does with an exception
+    ''' from a BeginInvoke call (Mono keeps such an exception in the call's result instead).
+    ''' </summary>
+    Private Sub raiseOnForm(ByVal ex As Exception)
+        Try
+            callingForm.raiseException(ex)
+        Catch raised As Exception
+            Application.OnThreadException(raised)
+        End Try
     End Sub
 
     Private Sub threadDone()

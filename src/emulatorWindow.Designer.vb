@@ -88,6 +88,8 @@ Partial Class EmulatorWindow
         'EmulatorWindow
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        ' The screens are drawn to exact pixels, so the window keeps its size whatever the font.
+        Me.AutoScale = False
         Me.BackColor = System.Drawing.Color.Black
         Me.ClientSize = New System.Drawing.Size(800, 600)
         Me.ContextMenu = Me.ContextMenu1

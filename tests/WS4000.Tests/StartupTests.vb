@@ -74,4 +74,47 @@ Public Class StartupTests
         Startup.getTimeZone()
         Assert.True(Startup.currentColorDepth() >= 24)
     End Sub
+
+    ' A validation or update whose work fails.
+    Private Class FailingWork
+        Inherits WorkerThread
+        Public Sub New(ByVal form As ThreadMarshalForm)
+            MyBase.New("failing", form)
+        End Sub
+        Protected Overrides Sub beginwork()
+            Throw New InvalidOperationException("worker failed")
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub WorkerExceptionIsLoggedAndShownInFatalError()
+        Dim dir As String = Path.GetTempPath()
+        Startup.errorLog = Path.Combine(dir, Guid.NewGuid().ToString("N") & ".log")
+        Startup.crashFile = Path.Combine(dir, Guid.NewGuid().ToString("N") & ".wav")
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
+        Dim handler = CType([Delegate].CreateDelegate(GetType(Threading.ThreadExceptionEventHandler), GetType(Startup).GetMethod("ThreadException", flags)), Threading.ThreadExceptionEventHandler)
+        Dim mainWindow As New ThreadMarshalForm
+        Dim handle As IntPtr = mainWindow.Handle
+        Startup.config = New ConfigData()
+        GetType(Startup).GetField("configWin", flags).SetValue(Nothing, New ConfigWindow())
+        AddHandler Application.ThreadException, handler
+        Try
+            Dim work As New FailingWork(mainWindow)
+            work.StartThread()
+            Assert.True(Dialogs.WaitFor(Function() GetType(Startup).GetField("fatalException", flags).GetValue(Nothing) IsNot Nothing, 20))
+        Finally
+            RemoveHandler Application.ThreadException, handler
+        End Try
+        Assert.True(mainWindow.exceptionRaised)
+        Assert.Contains("worker failed", File.ReadAllText(Startup.errorLog))
+
+        Startup.crashed = False
+        Dim shown As New FatalError(GetType(Startup).GetField("fatalException", flags).GetValue(Nothing))
+        shown.Show()
+        Assert.Contains("worker failed", shown.exception.Text)
+        Assert.Matches("^crash([0-9]|10)\.wav$", shown.soundFile)
+        shown.Close()
+        mainWindow.Close()
+        GetType(Startup).GetField("fatalException", flags).SetValue(Nothing, Nothing)
+    End Sub
 End Class
