@@ -41,7 +41,7 @@ case "${1:-}" in
         port="${PROXY_PORT:-8642}"
         mono "$top/stubs/WeatherProxy/bin/Debug/net48/WeatherProxy.exe" "$port" &
         proxy=$!
-        trap 'kill $proxy 2>/dev/null' EXIT
+        trap 'kill $proxy 2>/dev/null || true' EXIT
         sleep 1
         cd "$out"
         http_proxy="http://127.0.0.1:$port" mono WS4000.exe "$@"

@@ -17,6 +17,7 @@ Public MustInherit Class MediaFile
     Private _file As String
     Private _alias As String
     Private _timeFormat As String
+    Private _closed As Boolean
 
     ''' <summary>
     ''' Opens the file with GetOpenString under an alias no other MediaFile uses.
@@ -65,8 +66,12 @@ Public MustInherit Class MediaFile
         SendCommand("stop " & _alias)
     End Sub
 
+    ''' <summary>
+    ''' The play mode; Unknown once the file is closed.
+    ''' </summary>
     Public ReadOnly Property Status() As StatusInfo
         Get
+            If _closed Then Return StatusInfo.Unknown
             Select Case SendCommand("status " & _alias & " mode")
                 Case "playing" : Return StatusInfo.Playing
                 Case "paused" : Return StatusInfo.Paused
@@ -98,10 +103,13 @@ Public MustInherit Class MediaFile
     End Property
 
     ''' <summary>
-    ''' Closes the alias; later commands on it fail.
+    ''' Closes the alias; later commands on it fail. As with any IDisposable, a second call does
+    ''' nothing.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        If _closed Then Exit Sub
         SendCommand("close " & _alias)
+        _closed = True
     End Sub
 
     ''' <summary>
