@@ -293,6 +293,7 @@ Partial Public Class ConfigWindow
                 ' Both limits apply: 138x110 or 139x109 is rejected.
                 If newImg.Width <= 138 AndAlso newImg.Height <= 109 Then
                     Startup.config.logo = newImg
+                    Me.btnLogoClr.Enabled = True
                     Me.StatusBar.Text = "Logo has been set."
                 Else
                     MessageBox.Show("The specified image is outside the bounds of the maximum allowable image size", "Image area too large", MessageBoxButtons.OK, MessageBoxIcon.Error)

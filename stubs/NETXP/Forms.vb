@@ -123,7 +123,7 @@ Namespace NETXP.Forms
         Private WithEvents closeButton As New Button
 
         Public Sub New()
-            ClientSize = New Size(420, 330)
+            ClientSize = New Size(420, 360)
             FormBorderStyle = FormBorderStyle.FixedDialog
             MaximizeBox = False
             MinimizeBox = False
@@ -145,7 +145,7 @@ Namespace NETXP.Forms
                 link.ForeColor = SystemColors.HotTrack
                 link.Cursor = Cursors.Hand
             Next
-            closeButton.SetBounds(330, 296, 75, 23)
+            closeButton.SetBounds(330, 326, 75, 23)
             Controls.AddRange(rows)
             Controls.Add(closeButton)
             AcceptButton = closeButton

@@ -43,4 +43,37 @@ Public Class Dialogs
         Dim m = type.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance)
         Return m.Invoke(target, args)
     End Function
+
+    ''' <summary>
+    ''' Answers the dialogs (message boxes, InputWindow, file dialogs) that show while an action
+    ''' runs, the top one each time, in order: "Yes" clicks the control with that text, "name>OK"
+    ''' first puts name in the dialog's text box. Returns "caption: text" of each message box.
+    ''' </summary>
+    Public Shared Function Answer(ByVal action As Action, ByVal ParamArray answers As String()) As ArrayList
+        Dim seen As New ArrayList, left As New Queue(Of String)(answers), last As Form = Nothing
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim answerer As New Timer With {.Interval = 50}
+        AddHandler answerer.Tick, Sub()
+                                      Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                                      If top Is Nothing OrElse top Is last OrElse left.Count = 0 Then Return
+                                      last = top
+                                      Dim a() As String = left.Dequeue().Split(">"c), all As New List(Of Control)
+                                      Dim walk As Action(Of Control) = Sub(c)
+                                                                           For Each k As Control In c.Controls : all.Add(k) : walk(k) : Next
+                                                                       End Sub
+                                      walk(top)
+                                      If a.Length = 2 Then all.First(Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown).Text = a(0)
+                                      Dim text = top.GetType().GetField("msgbox_text", flags)
+                                      If text IsNot Nothing Then seen.Add(top.Text & ": " & CStr(text.GetValue(top)))
+                                      Dim target As Control = all.First(Function(c) c.Text.Replace("&", "") = a(a.Length - 1))
+                                      top.BeginInvoke(Sub() target.GetType().GetMethod("OnClick", flags).Invoke(target, {EventArgs.Empty}))
+                                  End Sub
+        answerer.Start()
+        Try
+            action()
+        Finally
+            answerer.Dispose()
+        End Try
+        Return seen
+    End Function
 End Class
