@@ -222,6 +222,8 @@ Public Class RegionalMap
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 
+        ' Mono ignores Close on a disabled window, so the frozen form is enabled again first.
+        Me.Enabled = True
         Me.Close()
 
     End Sub
