@@ -53,34 +53,44 @@ Public Class ProxyServer
     End Sub
 
     ''' <summary>
-    ''' Reads one request ("GET http://host/path?query HTTP/1.1" and its headers), answers it and
-    ''' closes the connection. No answer is a 404; a failing one a 500 with its message.
+    ''' Answers the requests of one connection ("GET http://host/path?query HTTP/1.1" and its
+    ''' headers) until the client closes it, as a keep-alive proxy does. No answer is a 404; a
+    ''' failing one a 500 with its message.
     ''' </summary>
     Private Sub serve(ByVal client As Object)
         Using c As TcpClient = CType(client, TcpClient)
+            c.NoDelay = True
             Dim stream As NetworkStream = c.GetStream()
             Dim reader As New StreamReader(stream, Encoding.ASCII)
-            Dim url As String = reader.ReadLine().Split(" "c)(1)
-            Do Until String.IsNullOrEmpty(reader.ReadLine())
-            Loop
-            Dim status As String = "200 OK"
-            Dim type As String = "text/html"
-            Dim body() As Byte
             Try
-                body = services.Answer(New Uri(url), type)
-                If body Is Nothing Then
-                    status = "404 Not Found"
-                    body = Encoding.ASCII.GetBytes("Not Found")
-                End If
-            Catch ex As Exception
-                status = "500 Internal Server Error"
-                body = Encoding.ASCII.GetBytes(ex.Message)
+                Dim line As String = reader.ReadLine()
+                Do Until String.IsNullOrEmpty(line)
+                    Dim url As String = line.Split(" "c)(1)
+                    Do Until String.IsNullOrEmpty(reader.ReadLine())
+                    Loop
+                    Dim status As String = "200 OK"
+                    Dim type As String = "text/html"
+                    Dim body() As Byte
+                    Try
+                        body = services.Answer(New Uri(url), type)
+                        If body Is Nothing Then
+                            status = "404 Not Found"
+                            body = Encoding.ASCII.GetBytes("Not Found")
+                        End If
+                    Catch ex As Exception
+                        status = "500 Internal Server Error"
+                        body = Encoding.ASCII.GetBytes(ex.Message)
+                    End Try
+                    Console.WriteLine(status.Substring(0, 3) & " " & url)
+                    Dim head() As Byte = Encoding.ASCII.GetBytes("HTTP/1.1 " & status & vbCrLf & "Content-Type: " & type & vbCrLf & _
+                        "Content-Length: " & body.Length & vbCrLf & vbCrLf)
+                    stream.Write(head, 0, head.Length)
+                    stream.Write(body, 0, body.Length)
+                    line = reader.ReadLine()
+                Loop
+            Catch ex As IOException
+                ' The client went away.
             End Try
-            Console.WriteLine(status.Substring(0, 3) & " " & url)
-            Dim head() As Byte = Encoding.ASCII.GetBytes("HTTP/1.1 " & status & vbCrLf & "Content-Type: " & type & vbCrLf & _
-                "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
-            stream.Write(head, 0, head.Length)
-            stream.Write(body, 0, body.Length)
         End Using
     End Sub
 End Class

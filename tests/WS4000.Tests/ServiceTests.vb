@@ -8,9 +8,11 @@ Public Class ServiceTests
     Private Shared example As ConfigData
     Private Shared localShown, regionalShown As ArrayList
 
-    Shared Sub New()
-        Dim port As Integer = New WeatherProxy.ProxyServer(WeatherProxy.ProxyServer.DataFolder()).Start(0)
-        WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & port)
+    Private Shared proxy As New WebProxy("http://127.0.0.1:" & New WeatherProxy.ProxyServer(WeatherProxy.ProxyServer.DataFolder()).Start(0))
+
+    ' Every test reaches the stand-in as the program's proxy.
+    Public Sub New()
+        WebRequest.DefaultWebProxy = proxy
     End Sub
 
     ' A city as CityWizard makes it.
@@ -117,6 +119,25 @@ Public Class ServiceTests
         Assert.True(u.updateSucceeded AndAlso barFull)
         Assert.Equal(5, Startup.config.localRadar.imageCollection.last)
         Assert.False(Startup.config.travelCities.getCity(23).Forecast.badData())
+    End Sub
+
+    ' WS4000.exe /forceupdate: UpdateWindow with every segment, then config.dat is written.
+    <Fact>
+    Public Sub ForceUpdateUpdatesEverySegmentAndSaves()
+        useExample()
+        Startup.config.radarStation = "KMPX"
+        Startup.configFile = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dat")
+        Startup.forceUpdate = True
+        Try
+            Dim u As New UpdateWindow()
+            Dialogs.AutoClose(Sub() u.ShowDialog())
+            Assert.True(u.updateSucceeded)
+            Assert.True(Startup.writeFile(Startup.configFile, Startup.config))
+        Finally
+            Startup.forceUpdate = False
+        End Try
+        Assert.True(Startup.config.currentRadar.isCurrent() AndAlso Startup.config.localRadar.isCurrent())
+        Assert.True(IO.File.Exists(Startup.configFile))
     End Sub
 
     <Fact>
