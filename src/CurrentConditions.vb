@@ -20,7 +20,6 @@ Public Class CurrentConditions : Inherits DataSegment
     ''' </summary>
     Private Sub drawRow(ByRef g As Graphics, ByVal label As String, ByVal value As String, ByVal y As Integer)
         Dim tf As New StringFormat
-        Dim bodyFont As New Font("4000 Monospaced", 28, FontStyle.Regular)
         drawText(g, label, bodyFont, New RectangleF(410, y, 340, 44), Brushes.White, tf, False, False)
         tf.Alignment = StringAlignment.Far
         drawText(g, value, bodyFont, New RectangleF(410, y, 340, 44), Brushes.White, tf, False, False)
@@ -33,7 +32,6 @@ Public Class CurrentConditions : Inherits DataSegment
         Dim canvas As Image = New Bitmap(background)
         Dim g As Graphics = Graphics.FromImage(canvas)
         Dim tf As New StringFormat
-        Dim bodyFont As New Font("4000 Monospaced", 28, FontStyle.Regular)
 
         drawText(g, "Current", headerFont, New RectangleF(200, 38, 304, 44), Brushes.Yellow, tf, True, False)
         drawText(g, "Conditions", headerFont, New RectangleF(200, 73, 304, 44), Brushes.Yellow, tf, True, False)

@@ -7,6 +7,8 @@ Public MustInherit Class DataSegment : Inherits SegmentDisplay
     ' The text area inside the blue box, below the logo box that ends at y 142. NWSSegment pages
     ' its text against this size, and its constructor reads it, so it is set here.
     Protected rect As New RectangleF(65, 145, 670, 350)
+    ' The body font of every data box screen.
+    Protected bodyFont As New Font("4000 Monospaced", 28, FontStyle.Regular)
 
     Public Sub New(ByRef eWin As EmulatorWindow, ByVal interval As Integer)
         MyBase.New(eWin, interval)
@@ -30,7 +32,7 @@ Public MustInherit Class DataSegment : Inherits SegmentDisplay
     Protected Sub printData(ByRef g As Graphics, ByVal text As String)
         Dim format As New StringFormat
         format.FormatFlags = StringFormatFlags.LineLimit
-        drawText(g, text, New Font("4000 Monospaced", 28, FontStyle.Regular), rect, Brushes.White, format, False, False)
+        drawText(g, text, bodyFont, rect, Brushes.White, format, False, False)
     End Sub
 
 End Class

@@ -24,7 +24,6 @@ Public Class ExtendedForecast : Inherits DataSegment
         Dim canvas As Image = New Bitmap(background)
         Dim g As Graphics = Graphics.FromImage(canvas)
         Dim tf As New StringFormat
-        Dim bodyFont As New Font("4000 Monospaced", 28, FontStyle.Regular)
         Dim tempFont As New Font("4000 Tall Compressed", 35, FontStyle.Regular)
         Dim days() As WeatherForecast = Nothing
 

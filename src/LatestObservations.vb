@@ -17,7 +17,6 @@ Public Class LatestObservations : Inherits DataSegment
         Dim canvas As Image = New Bitmap(background)
         Dim g As Graphics = Graphics.FromImage(canvas)
         Dim tf As New StringFormat
-        Dim bodyFont As New Font("4000 Monospaced", 28, FontStyle.Regular)
 
         drawText(g, "Latest", headerFont, New RectangleF(200, 38, 304, 44), Brushes.Yellow, tf, True, False)
         drawText(g, "Observations", headerFont, New RectangleF(200, 73, 304, 44), Brushes.Yellow, tf, True, False)
