@@ -26,6 +26,7 @@ display() {
 }
 
 export TZ="$tzdir/${ZONE:-Eastern}"
+export LANG=en_US.UTF-8  # Mono takes the culture from LANG; the program expects US English
 export MONO_IOMAP=all
 case "${1:-}" in
     test)
