@@ -203,14 +203,9 @@ End Class
             Throw New AstException("Invalid date")
         End If
 
-        Dim begin As DateTime = data(Now.Year - startYear, Now.Month() - 1, Now.Day - 1)._begin
-        Dim endTime As DateTime = data(Now.Year - startYear, Now.Month() - 1, Now.Day() - 1)._end
-        Dim difference As Integer
-
-        'adjust for change in time zone
-        difference = getTimeZone() - _timeZone 'difference between current time zone and time zone of data
-        begin = begin.AddHours(difference)
-        endTime = endTime.AddHours(difference)
+        ' Both are moved into the current time zone.
+        Dim begin As DateTime = rises(Now)
+        Dim endTime As DateTime = sets(Now)
 
         ' Both bounds count as daytime.
         If Now >= begin AndAlso Now <= endTime Then
@@ -222,7 +217,8 @@ End Class
     End Function
 
     ''' <summary>
-    ''' The begin time held for day's date, moved by the zone difference nightTime applies.
+    ''' The begin time held for day's date, moved by the difference between the current time
+    ''' zone and the zone of the data.
     ''' </summary>
     Public Function rises(ByVal day As DateTime) As DateTime
         Return data(day.Year - startYear, day.Month - 1, day.Day - 1)._begin.AddHours(getTimeZone() - _timeZone)
