@@ -66,6 +66,7 @@ Public Class ServiceTests
             Assert.True(.moon.upToDate())
             Assert.True(.ccCity.Obs.valid())
             Assert.True(.ccCity.PrecipInfo.PrecipValue > 0)
+            Assert.Equal(MonthName(Now.Month), .ccCity.PrecipInfo.Month) ' the bottom bar's month, read from the US English long date
             Assert.Equal(6, .obsCities.last)
             Assert.All(Enumerable.Range(0, 7), Sub(i) Assert.True(.obsCities.getCity(i).Obs.valid()))
             Dim fargo As CityClass = .regionalCities.getCity(0)
