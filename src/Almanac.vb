@@ -85,6 +85,7 @@ Public Class Almanac : Inherits SegmentDisplay
             moonGraph.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
             ' The phase text doubles as the image file name, e.g. phase & ".gif".
             moonGraph.DrawImage(getImage(moonDat(ctr).phase & ".gif"), New RectangleF(0, 0, bmp.Width, bmp.Height), getImage(moonDat(ctr).phase & ".gif").GetBounds(GraphicsUnit.Pixel), GraphicsUnit.Pixel)
+            moonGraph.Dispose()
             moons(ctr).Width = bmp.Width
             moons(ctr).Height = bmp.Height
             moons(ctr).Image = bmp
@@ -109,6 +110,8 @@ Public Class Almanac : Inherits SegmentDisplay
         'display new image in eWin.mainPanel
         repaintBox(eWin.Logo, backImage)
         eWin.mainPanel.BackgroundImage = backImage
+        titleFont.Dispose()
+        font2.Dispose()
 
         eWin.clockOn = True
     End Sub

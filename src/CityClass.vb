@@ -35,10 +35,10 @@
     End Sub
 
     ''' <summary>
-    ''' Parses the "Name, ST" text made by listBoxText. Text without a comma throws, and the data
-    ''' objects stay Nothing.
+    ''' Parses the "Name, ST" text made by listBoxText. Text without a comma throws.
     ''' </summary>
     Public Sub New(ByVal listboxItem As Object)
+        Me.New()
         Dim line As String = CStr(listboxItem)
         Dim vals As String()
 

@@ -292,6 +292,8 @@ Public Class CityWizard
         form.Text = "Select city position"
         form.StartPosition = FormStartPosition.CenterParent
         form.ShowDialog(Me)
+        form.BackgroundImage.Dispose()
+        form.Dispose()
 
         ' Counts as placed once the map dialog closes, however it was closed.
         hasSetLoc = True

@@ -109,13 +109,16 @@ Partial Public Class ConfigWindow
     End Sub
 
     Private Sub runEmulator()
+        Dim screenG As Graphics = Me.CreateGraphics()
+        Dim dpi96 As Boolean = screenG.DpiX = 96.0 AndAlso screenG.DpiY = 96.0
+        screenG.Dispose()
         If Not config.enoughData Then 'If there isn't enough data, don't run the emulator
             MessageBox.Show("Unable to run the emulator. There is not enough data in the configuration in memory. In order for the emulator to be run, all data in the local, regional, and radar tab must first be verified." & vbCrLf & vbCrLf & "NOTE: Any subsequent changes made to the local, regional, travel, and radar tabs after first-time data verification do NOT take effect until you RE-verify this data by pressing the verify button on the bottom of the tab.", "Not enough data", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         ElseIf currentColorDepth() < 24 Then 'Check for a compatible color depth, as it is set by the operating system and cannot be changed from within the app
             MessageBox.Show("Sorry. Your color depth must be set to at least 24 bits to run the emulator. Your current color depth is only " & currentColorDepth().ToString() & " bits.", "Unsupported color depth", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
-        ElseIf Not (Me.CreateGraphics.DpiX = 96.0 AndAlso Me.CreateGraphics.DpiY = 96.0) Then 'Check for the correct font DPI settings
+        ElseIf Not dpi96 Then 'Check for the correct font DPI settings
             MessageBox.Show("Sorry. You need to have your font DPI setting set to 96 in order to run the emulator. Please change the setting to 96, restart your computer, and rerun the emulator.", "Incompatible DPI setting", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If

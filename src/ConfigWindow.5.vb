@@ -33,6 +33,8 @@ Partial Public Class ConfigWindow
          newMap = Nothing
          regBox.Enabled = True
       End If
+      mapDialog.BackgroundImage.Dispose()
+      mapDialog.Dispose()
    End Sub
 
    Private Function selectedRCity() As CityClass
@@ -286,7 +288,7 @@ Partial Public Class ConfigWindow
       currentProfile = rProfile
       MessageBox.Show("Profile has been renamed and changes have been saved.", "Rename complete", MessageBoxButtons.OK, MessageBoxIcon.Information)
       refreshProfiles()
-      selectProfile(currentProfile)
+      selectProfile(rProfile)
    End Sub
 
    Private Sub newP_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles newP.Click
@@ -378,6 +380,7 @@ Partial Public Class ConfigWindow
          Return
       End Try
       If result = Windows.Forms.DialogResult.Cancel Then
+         fileDialog.Dispose()
          Return
       End If
       Dim filenames As String() = fileDialog.FileNames

@@ -83,7 +83,7 @@ Partial Public Class ConfigWindow
             Else
                 Startup.config.travelTimerSleepInterval = 0
             End If
-        Else
+        ElseIf Not Me.moreAccuracy.Checked Then
             Startup.config.travelTimerSleepInterval = 1
         End If
     End Sub
@@ -152,6 +152,7 @@ Partial Public Class ConfigWindow
             Dim drawer As Graphics = Graphics.FromImage(displayImage)
 
             drawer.DrawImage(radar.lastestRadar, New Rectangle(0, 0, displayImage.Width, displayImage.Height))
+            drawer.Dispose()
             Me.radarPreview.BackgroundImage = displayImage
             Me.radarValidate.Enabled = True
         Else
@@ -296,6 +297,7 @@ Partial Public Class ConfigWindow
                     Me.btnLogoClr.Enabled = True
                     Me.StatusBar.Text = "Logo has been set."
                 Else
+                    newImg.Dispose()
                     MessageBox.Show("The specified image is outside the bounds of the maximum allowable image size", "Image area too large", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
             Catch exp As Exception

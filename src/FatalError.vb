@@ -47,14 +47,12 @@ ByVal dwDuration As Integer) As Integer
     Private Sub playBomb()
         ' The sound is copied to Startup.crashFile because SoundFile opens it by path, and the
         ' file is deleted once playback ends.
-        Dim f As New System.IO.FileStream(Startup.crashFile, IO.FileMode.OpenOrCreate)
-        Dim b As System.IO.Stream
-        Dim buff() As Byte
-        b = Startup.getResource(Me.soundFile)
-        ReDim buff((b.Length - 1))
-        b.Read(buff, 0, buff.Length)
-        f.Write(buff, 0, buff.Length)
-        f.Close()
+        Using f As New System.IO.FileStream(Startup.crashFile, IO.FileMode.Create), b As System.IO.Stream = Startup.getResource(Me.soundFile)
+            Dim buff() As Byte
+            ReDim buff((b.Length - 1))
+            b.Read(buff, 0, buff.Length)
+            f.Write(buff, 0, buff.Length)
+        End Using
         bomb = New Org.Mentalis.Multimedia.SoundFile(Startup.crashFile)
         bomb.Play()
         ' Waits for the sound's length plus 100 so that Dispose and the delete do not cut it
@@ -104,10 +102,15 @@ ByVal dwDuration As Integer) As Integer
 
     Private Sub FatalError_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         If Not bombThd Is Nothing Then
-            ' Stops the sound thread if it is still running when the dialog closes.
+            ' Stops the sound thread if it is still running when the dialog closes, then releases
+            ' the sound and its file.
             bombThd.Abort()
+            bombThd.Join()
+            If Not bomb Is Nothing Then bomb.Dispose()
+            System.IO.File.Delete(Startup.crashFile)
         End If
-        If Startup.publicVersion = False Then
+        ' The silent close of a later FatalError started no sound thread and opens no page.
+        If Startup.publicVersion = False AndAlso Not bombThd Is Nothing Then
             System.Diagnostics.Process.Start("http://www.emulator-forum.example/forum/index.php?act=Post&CODE=02&f=7&t=184")
         End If
     End Sub

@@ -44,7 +44,7 @@ Public Class InputWindow
         End If
     End Sub
 
-    Private Sub userInput_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles userInput.KeyUp
+    Private Sub userInput_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles userInput.KeyDown
         If e.KeyCode = Keys.Return Then
             Me.okBtn.PerformClick()
         End If

@@ -71,6 +71,7 @@ Public Class NWSSegment
 		Dim g = eWin.CreateGraphics
 		g.MeasureString(dataText, printFont, size, format, fit, lineFilled)
 		g.Dispose()
+		printFont.Dispose()
 		Return fit  'Chars that fit
 	End Function
 
@@ -133,6 +134,7 @@ Public Class NWSSegment
 					Dim g As System.Drawing.Graphics
 					g = System.Drawing.Graphics.FromImage(newBack)
 					drawText(g, "Local Forecast", headerFont, New RectangleF(191, 55, 350, 44), Brushes.Yellow, format, True, False)
+					g.Dispose()
 					background = newBack
 
 					If config.homeCity.Forecast.warningsIssued AndAlso Not config.homeCity.Forecast.badData Then
@@ -155,8 +157,10 @@ Public Class NWSSegment
 				Dim g As System.Drawing.Graphics
 				g = System.Drawing.Graphics.FromImage(newBack)
 				drawText(g, "Local Update", headerFont, New RectangleF(195, 65, 350, 54), Brushes.Yellow, format, False, False)
+				g.Dispose()
 				g = System.Drawing.Graphics.FromImage(newBack)
 				drawText(g, "NAT'L WEATHER SERVICE", stamp_font, New RectangleF(188, 35, 450, 25), Brushes.Yellow, format, False, False)
+				g.Dispose()
 				background = newBack
 				' Only the first call passes the text. Later calls print "" so that only the
 				' overflow pages show.

@@ -165,12 +165,13 @@ Public Class ObjCollection
 	End Sub
 
 	Public Sub Sort()
-		' Array.Sort puts Nothing before items, so empty slots land at the front. The loop shifts
-		' the filled slots back to start at 0.
-		System.Array.Sort(_items)
+		' Only the filled slots are sorted; the slots past _index may still hold old references.
+		' Array.Sort puts Nothing before items, so a Nothing item lands at the front. The loop
+		' shifts the filled slots back to start at 0.
+		System.Array.Sort(_items, 0, _index + 1)
 		If _items(0) Is Nothing Then
 			Dim last = -1
-			For i As Integer = 0 To _items.GetUpperBound(0)
+			For i As Integer = 0 To _index
 				If _items(i) IsNot Nothing Then
 					last += 1
 					_items(last) = _items(i)

@@ -136,16 +136,20 @@ Public Class RegionalMap
             g = Graphics.FromImage(Me.BackgroundImage)
         End If
         Dim s As New StringFormat
+        Dim nameFont As New Font("4000 Condensed", 29, FontStyle.Regular), tempFont As New Font("4000 Tall Compressed", 35, FontStyle.Regular)
         s.Alignment = StringAlignment.Center
-        Startup.drawText(g, theCity.getName, New Font("4000 Condensed", 29, FontStyle.Regular), _
+        Startup.drawText(g, theCity.getName, nameFont, _
             New RectangleF(box.Location.X - 393, box.Location.Y - 34, 800, 40), Brushes.White, s, False, False)
 
 
         s.Alignment = StringAlignment.Far
         ' The temperature is a fixed sample value.
-        Startup.drawText(g, "75", New Font("4000 Tall Compressed", 35, FontStyle.Regular), _
+        Startup.drawText(g, "75", tempFont, _
             New RectangleF(box.Location.X - 195, box.Location.Y + 4, 200, 90), Brushes.Yellow, s, False, False)
         g.Dispose()
+        s.Dispose()
+        nameFont.Dispose()
+        tempFont.Dispose()
 
 
     End Sub

@@ -292,6 +292,9 @@ Public Class RegionalSegment : Inherits CityForecastSegment
             Startup.repaintBox(condBoxes(i), canvas)
             condBoxes(i).Visible = True
         Next
+        tf.Dispose()
+        headerFont.Dispose()
+        tempFont.Dispose()
 
     End Sub
 
@@ -351,6 +354,11 @@ Public Class RadarSegment : Inherits SegmentDisplay
         animation.Dispose()
         eWin.mainPanel.BackgroundImage = Nothing
         radarPanel.Dispose()
+        If Not localRadarImages Is Nothing Then
+            For Each frame As Image In localRadarImages
+                If Not frame Is Nothing Then frame.Dispose()
+            Next
+        End If
         localRadarImages = Nothing
         ' Undoes what display hid; while a warning is up, the bottom bar was left alone.
         If Not eWin.warning Then

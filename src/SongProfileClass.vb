@@ -243,7 +243,6 @@ Option Strict On
         p.Segments.add(New SegmentInfo("Travel Cities Forecast", "TF", 48000))
         p.Segments.add(New SegmentInfo("Almanac", "AL", 12000))
         p.Segments.add(New SegmentInfo("Current Radar", "CR", 12000))
-        p.RemovedSegments.add(New SegmentInfo("Travel Cities Forecast", "TF", 48000))
         p.RemovedSegments.add(New SegmentInfo("Regional Observations", "RO", 12000))
         p.RemovedSegments.add(New SegmentInfo("Local Radar", "LR", 15500))
         p.RemovedSegments.add(New SegmentInfo("Current Conditions", "CC", 12002))

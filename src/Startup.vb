@@ -164,9 +164,8 @@ Module Startup
     'This takes the UTC time and sees whether it's in daylight savings time and transforms it to 
     'local time by adding on the offset
     Public Function localTimeFromUTC(ByVal utcTime As DateTime) As DateTime
-        ' The added hour comes from daylightOffset() at the current time, not at utcTime. A time
-        ' from the other side of a daylight saving change gets the current offset.
-        localTimeFromUTC = utcTime.ToLocalTime().AddHours(daylightOffset())
+        ' ToLocalTime applies the daylight saving offset in force at utcTime.
+        localTimeFromUTC = utcTime.ToLocalTime()
     End Function
     'This gets what the latest version is as reported by the server
     Public Function latestVersion() As String

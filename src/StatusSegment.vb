@@ -24,6 +24,7 @@ Public Class StatusSegment
         ' Header text is drawn at the top, left-aligned through sf.
         drawText(g, "Updating Data", headerFont, New RectangleF(191, 55, 350, 44), Brushes.Yellow, sf, True, False)
         printData(g, "Please wait while your local forecast obtains the latest weather information...")
+        g.Dispose()
 
 
         eWin.mainPanel.BackgroundImage = b

@@ -97,6 +97,7 @@ Public Class TravelCitiesForecast
 
         tray = Graphics.FromImage(screen)
         drawText(tray, "Travel Forecast", displayFont, New RectangleF(191, 31, 304, 44), Brushes.Yellow, justify, False, False)
+        tray.Dispose()
 
         ' The travel city list and forecasts are read under the config lock because the update
         ' job writes them.
@@ -105,6 +106,7 @@ Public Class TravelCitiesForecast
 
             tray = Graphics.FromImage(screen)
             drawText(tray, "For " & chosenDay, displayFont, New RectangleF(191, 65, 304, 44), Brushes.Yellow, justify, False, False)
+            tray.Dispose()
 
             Dim highLowTodayText As String ' should be high low
             Dim highLowTomorrowText As String ' should be low high
@@ -123,13 +125,16 @@ Public Class TravelCitiesForecast
 
             tray = Graphics.FromImage(screen)
             drawText(tray, IIf(today, highLowTodayText, highLowTomorrowText), numFont, New RectangleF(htlx, 112, 304, 25), Brushes.Yellow, justify, False, False)
+            tray.Dispose()
+            numFont.Dispose()
+            displayFont.Dispose()
 
 
             Dim i As Integer
             Dim city As CityClass
             ' Rows start at Y = 21 + i * 90, so 21, 111, 201, 291 and 381. Each row is 80
             ' high, leaving a 10-pixel gap.
-            For i = 0 To 4
+            For i = 0 To Math.Min(4, Startup.config.travelCities.last)
                 city = Startup.config.travelCities.getCity(i)
                 travelCities.add(New TravelCity(citiesPanel, city.Name, cityForecasts(i), backBrush, today, 21 + (i * 90)))
             Next
@@ -158,6 +163,7 @@ Public Class TravelCitiesForecast
 
         citiesPanel.Visible = True
         eWin.mainPanel.BackgroundImage = New Bitmap(screen)
+        screen.Dispose()
         eWin.clockOn = True
         eWin.Logo.Visible = True
         scroll.StartTimer()
@@ -255,8 +261,12 @@ Public Class TravelCitiesForecast
             cityTray.FillRectangle(backBrush, New Rectangle(0, 0, cityImage.Width, cityImage.Height))
 
             cityNamePanel.BackgroundImage = New Bitmap(cityImage)
+            cityTray.Dispose()
+            cityImage.Dispose()
             cityTray = Graphics.FromImage(cityNamePanel.BackgroundImage)
             drawText(cityTray, cityName, cityFont, New RectangleF(0, 10, cityNamePanel.Width, cityNamePanel.Height), Brushes.Yellow, justify, False, False)
+            cityTray.Dispose()
+            cityFont.Dispose()
 
             cityWeather = New PictureBox
             tempPanel = New Panel
@@ -279,6 +289,8 @@ Public Class TravelCitiesForecast
                 cityTray.FillRectangle(backBrush, New Rectangle(0, 0, cityImage.Width, cityImage.Height))
 
                 cityWeather.BackgroundImage = New Bitmap(cityImage)
+                cityTray.Dispose()
+                cityImage.Dispose()
                 ' 425 + 90 + 1 = 516.
                 tempPanel.Location = New Point(cityWeather.Location.X + cityWeather.Width + 1, 0)
                 tempPanel.Parent = parent
@@ -289,6 +301,8 @@ Public Class TravelCitiesForecast
                 cityTray.FillRectangle(backBrush, New Rectangle(0, 0, cityImage.Width, cityImage.Height))
 
                 tempPanel.BackgroundImage = New Bitmap(cityImage)
+                cityTray.Dispose()
+                cityImage.Dispose()
 
                 Dim highText As String
                 Dim lowText As String
@@ -309,11 +323,14 @@ Public Class TravelCitiesForecast
 
                 cityTray = Graphics.FromImage(tempPanel.BackgroundImage)
                 drawText(cityTray, highText, cityTempFont, New RectangleF(-105, 10, tempPanel.Width, tempPanel.Height), Brushes.Yellow, justify, False, False)
+                cityTray.Dispose()
 
                 cityTray = Graphics.FromImage(tempPanel.BackgroundImage)
                 drawText(cityTray, lowText, cityTempFont, New RectangleF(-20, 10, tempPanel.Width, tempPanel.Height), Brushes.Yellow, justify, False, False)
+                cityTray.Dispose()
 
             End If
+            cityTempFont.Dispose()
 
             Me.Y = Y
             Me.Visible = True

@@ -55,7 +55,7 @@ Public NotInheritable Class ValidateLocalClass
                 config.homeCity.Zone = configWin.Zone.Text
                 config.homeCity.populateForecastData()
             Catch exp As ForecastException
-                updateStatus("The home zone you entered is not valid.")
+                showError("The home zone you entered is not valid.")
                 Exit Sub
             End Try
 

@@ -151,9 +151,11 @@ Public Class WeatherForecastData
             day = matchHeaderRegex.Groups(7).ToString
             year = matchHeaderRegex.Groups(8).ToString
 
-            ' Converts PM to the 24-hour clock; 12 PM stays 12.
+            ' Converts PM to the 24-hour clock; 12 PM stays 12 and 12 AM becomes 0.
             If ampm = "PM" AndAlso hour <> 12 Then
                 hour += 12
+            ElseIf ampm = "AM" AndAlso hour = 12 Then
+                hour = 0
             End If
             ' Example: EDT gives -5 + 1 = -4 hours from UTC.
             hoursOffset = issueTimeZone(tzone, daylightOffset)
@@ -164,7 +166,7 @@ Public Class WeatherForecastData
             issueTime = New DateTime(year, monthInt, day, hour, min, 0)
             issueTimeUTC = issueTime.AddHours(addHours).ToUniversalTime
 
-            If issueTime.Subtract(Now.ToUniversalTime).TotalMinutes > 30 Then
+            If issueTimeUTC.Subtract(Now.ToUniversalTime).TotalMinutes > 30 Then
                 'If issuetime is in the future by more then 30 minutes, then the file published  
                 'by the NWS doesnt have any good data in it
                 failed = True
@@ -375,6 +377,7 @@ Public Class WeatherForecastData
         newCity.today = today
         newCity.state = state
         newCity.zone = zone
+        newCity.failed = failed
         Return newCity
     End Function
 
@@ -620,13 +623,13 @@ Public Class WeatherForecastData
                 ' means mid-decade: 40S gives 45, TEENS gives 15.
                 If loQuant Then
                     loTemp = quantTemp(nums.Groups(1).ToString, loTemp)
-                ElseIf nums.Groups(3).Success OrElse loTemp = 10 Then
+                ElseIf nums.Groups(3).Success OrElse nums.Groups(2).ToString = "TEENS" Then
                     'Add 5 if teens or "#s" is given as temp
                     loTemp += 5
                 End If
                 If hiQuant Then
                     hiTemp = quantTemp(nums.Groups(5).ToString, hiTemp)
-                ElseIf nums.Groups(7).Success OrElse hiTemp = 10 Then
+                ElseIf nums.Groups(7).Success OrElse nums.Groups(6).ToString = "TEENS" Then
                     'Add 5 if teens or "#s" is given as temp
                     hiTemp += 5
                 End If
@@ -654,7 +657,7 @@ Public Class WeatherForecastData
                     qtext = nums.Groups(1).ToString
                     Return quantTemp(qtext, temp)
                 End If
-                If nums.Groups(3).Success OrElse temp = 10 Then
+                If nums.Groups(3).Success OrElse nums.Groups(2).ToString = "TEENS" Then
                     'Add 5 if teens or "#s" is given as temp
                     temp += 5
                 End If
@@ -719,7 +722,7 @@ Public Class WeatherForecastData
                      "(\bMOSTLY CLOUDY\b|\bPARTLY SUNNY\b|\bPARTIAL SUNSHINE\b|\bMORE CLOUDS THAN SUN\b|\b(?:CONSIDERABLE|INCREASING|THICKENING|MIX(?:TURE)? OF SUN(?:SHINE)? AND) CLOUD(?:S|INESS)\b|\bCLOUDS AND SUN(?:SHINE)?\b|\bVARIABL(?:Y|E) CLOUD(?:S|INESS)\b)|" & _
                      "(\bPARTLY CLOUDY\b|\bHAZ(?:E|Y)\b|\bSUNSHINE THROUGH HIGH CLOUDS\b|\bSUN(?:SHINE)? MIX(?:ING|ED) WITH(?: SOME)?(?: AFTERNOON)? CLOUD(?:S|INESS)\b|\bMOSTLY (?:SUNNY|CLEAR)\b|\bCLEARING\b|\bDECREASING CLOUD(?:S|INESS)\b|\bINCREASING (?:AMOUNTS OF )?SUNSHINE\b)|" & _
                      "(\bSUNNY\b|\bABUNDANT SUNSHINE\b|\bCLEAR\b)|" & _
-                     "(\bFOG(?:GGY)?\b)")
+                     "(\bFOG(?:GY)?\b)")
         For q As Integer = 0 To wx_codes.Count - 1
             'Picks up the weather code designation (cloudy, patial sun, hazey, sunny, clear etc.
             cloudy = wx_codes(q).Groups(1).Success OrElse cloudy

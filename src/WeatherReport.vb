@@ -59,6 +59,7 @@ Public Class WeatherReport
             .downloadedTime = Me.downloadedTime
             .debugVar = Me.debugVar
             .remarks = Me.remarks
+            .bIndVar = Me.bIndVar
         End With
         Return copy
     End Function
@@ -266,7 +267,7 @@ Public Class WeatherReport
         Dim m As Match = timeRegex.Match(wc.Reply)
         If m.Success Then
             Dim metar As String
-            Dim tmpDate As Date = DateTime.Parse(m.Groups(3).Value)
+            Dim tmpDate As Date = DateTime.Parse(m.Groups(3).Value, Globalization.CultureInfo.InvariantCulture)
             tmpDate = tmpDate.AddHours(Convert.ToDouble(m.Groups(1).Value))
             tmpDate = tmpDate.AddMinutes(Convert.ToDouble(m.Groups(2).Value))
 
@@ -401,6 +402,7 @@ Public Class WeatherReport
     ''' </summary>
     Private Function getWeather(ByVal cond As String) As Weather
         Dim openThunder As Boolean = Regex.Match(cond, "\bTSVS\b").Success
+        cond = cond.Replace(" TSVS", "")
         Dim stronger As Boolean = cond.StartsWith("+")
         Dim weaker As Boolean = cond.StartsWith("-")
         ' Signs are stripped before the prefix tests below, since StartsWith only sees the

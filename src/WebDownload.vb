@@ -59,7 +59,11 @@ Public Class WebDownload
             Try
                 ' An ArgumentException here means the stream was not a readable image, and it is
                 ' recorded as a failure like a web error.
-                _image = Image.FromStream(httpresponse.GetResponseStream)
+                ' The image is read from a copy in memory, which stays open with it after the
+                ' response is closed.
+                Dim imageStream As New MemoryStream()
+                httpresponse.GetResponseStream.CopyTo(imageStream)
+                _image = Image.FromStream(imageStream)
             Catch argex As ArgumentException
                 'Failed query
                 failed = True
@@ -72,7 +76,11 @@ Public Class WebDownload
             httpstreamreader = New StreamReader(httpstream)
             ' The text is decoded with the StreamReader default encoding, not the charset the
             ' server declares.
-            response = httpstreamreader.ReadToEnd()
+            Try
+                response = httpstreamreader.ReadToEnd()
+            Finally
+                httpresponse.Close()
+            End Try
         End If
 
         httpresponse.Close()

@@ -46,6 +46,7 @@ Public Class EmulatorWindow
     ''' Timers are stopped before they are disposed. The song is stopped only when playing.
     ''' </summary>
     Public Sub cleanup()
+        If Not scrollThread Is Nothing Then scrollThread.Abort()
         Me.clockTimer.Stop()
         Me.rollOut.Stop()
         Me.barTimer.Stop()
@@ -158,7 +159,7 @@ Public Class EmulatorWindow
         If segI > chosenProfile.Segments.last Then
             segTimer.Enabled = False
             If config.loopLF Then
-                song.StopPlay()
+                If Not song Is Nothing Then song.StopPlay()
                 currentSegment.cleanUp()
                 Me.currentSegment = New StatusSegment(Me, 0)
                 currentSegment.display()
@@ -167,7 +168,8 @@ Public Class EmulatorWindow
                 Me.BottomBar.BackgroundImage = New Bitmap(Me.scrollImage)
                 Me.updater = New UpdateClass(Me)
                 updater.StartThread()
-                song.Dispose()
+                If Not song Is Nothing Then song.Dispose()
+                song = Nothing
                 Exit Sub
             ElseIf Not warning Then
                 Me.Close()
@@ -300,7 +302,11 @@ Public Class EmulatorWindow
         drawText(clockG, clockText, clockFont, clockRect, System.Drawing.Brushes.White, sf, False, False)
 
         clockG.Dispose()
+        clockFont.Dispose()
+        sf.Dispose()
+        Dim oldImg As Image = clockPanel.BackgroundImage
         clockPanel.BackgroundImage = clockImg
+        If Not oldImg Is Nothing Then oldImg.Dispose()
     End Sub
     Public Property clockOn() As Boolean
         Get
@@ -497,7 +503,9 @@ Public Class EmulatorWindow
         scrollThread.Start()
     End Sub
     Private Sub updateTextImg(ByRef textImg As Image)
+        Dim old As Image = Me.BottomBar.Image
         Me.BottomBar.Image = textImg
+        If Not old Is Nothing Then old.Dispose()
     End Sub
     Private Sub scrollworker()
         ' Moves the text 3 px per step of at least 10 ms. From 800 it takes 275 steps to pass -23.
@@ -519,6 +527,7 @@ Public Class EmulatorWindow
             Dim textImg As New Bitmap(Convert.ToInt32(warnRect.Width), Convert.ToInt32(warnRect.Height))
             Dim g As Graphics = Graphics.FromImage(textImg)
             drawText(g, Me.warnText, Me.bottomFont, Me.warnRect, Brushes.White, bsf, False, False)
+            g.Dispose()
             ' BottomBar belongs to the UI thread, so the frame is handed over with Invoke.
             Me.Invoke(New scrollUpdate(AddressOf updateTextImg), New Object() {textImg})
             textImg = Nothing
@@ -530,6 +539,7 @@ Public Class EmulatorWindow
         wav.Play()
         ' Waits out the sound plus 500 ms, with Length in the same units narrateTmr uses.
         System.Threading.Thread.Sleep(wav.Length + 500)
+        wav.Dispose()
         Dim i As Integer
         For i = 1 To 5 '//Beep phase 1
         Next

@@ -34,7 +34,7 @@ Public Class PrecipInfo
 			If allValues.Count > 3 Then
 				Dim m As Text.RegularExpressions.Match = allValues.Item(3)
 				If m.Groups(1).Success Then
-					_precipValue = Convert.ToDouble(m.Groups(1).Value)
+					_precipValue = Convert.ToDouble(m.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
 				End If
 			End If
 		End If

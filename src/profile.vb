@@ -43,6 +43,7 @@ Imports System.ComponentModel
 		_segments.add(New SegmentInfo("Latest Observations", "LO", 13000))
 		_segments.add(New SegmentInfo("Regional Observations", "RO", 10000))
 		_segments.add(New SegmentInfo("36 Hour Forecast", "36", 10666))
+		_segments.add(New SegmentInfo("Extended Forecast", "EF", 13001))
 		_segments.add(New SegmentInfo("Almanac", "AL", 13000))
 		_segments.add(New SegmentInfo("Travel Cities Forecast", "TF", 48000))
 		_segments.add(New SegmentInfo("Regional Forecast", "RF", 24001))

@@ -131,6 +131,28 @@ Public Class ConfigPanelTests
                                                 End Sub, "OK", "OK", "D>OK", "OK", "1D>OK", "OK", "Cancel", "OK")
         Assert.Equal({"Unable to delete flavor", "Unable to rename flavor", "Flavor already exists", "Error", "New Flavor"}, shown.Cast(Of String).Select(Function(m) m.Split(":"c)(0)))
         Assert.Equal(14, w.profileList.Items.Count)
+        ' Enter clicks OK as it goes down; its release, which closed the error box, clicks nothing.
+        Dim input As New InputWindow("New Flavor", "Name")
+        input.Show()
+        Dim box As TextBox = input.Controls.OfType(Of TextBox).Single()
+        box.Text = "1D"
+        Dim key = Sub(name As String) box.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {New KeyEventArgs(Keys.Return)})
+        Assert.Empty(Dialogs.AutoClose(Sub() key("OnKeyUp")))
+        Assert.Single(Dialogs.AutoClose(Sub() key("OnKeyDown")))
+        input.Close()
+    End Sub
+
+    <Fact>
+    Public Sub RegionalCitiesStaySortedAfterDeletesAndAdds()
+        Dim cities As New CityCollection(20)
+        For Each name As String In {"Ames", "Bemidji", "Cody"}
+            cities.addCity(New CityClass(name, "MN", "001"))
+        Next
+        cities.removeCity(2)
+        cities.removeCity(1)
+        cities.addCity(New CityClass("Zumbrota", "MN", "001"))
+        cities.Sort()
+        Assert.Equal({"Ames", "Zumbrota"}, {cities.getCity(0).Name, cities.getCity(1).Name})
     End Sub
 
     <Fact>
@@ -188,6 +210,12 @@ Public Class ConfigPanelTests
         Assert.Equal({20, 0}, {Startup.config.travelTimerInterval, Startup.config.travelTimerSleepInterval})
         w.advTimeCheck.Checked = False
         Assert.Equal({15, 1}, {Startup.config.travelTimerInterval, Startup.config.travelTimerSleepInterval})
+        ' A loaded config with more accuracy shows it ticked and keeps it.
+        Startup.config.travelTimerSleepInterval = 0
+        Dim loaded As New ConfigWindow()
+        loaded.Show()
+        Assert.True(loaded.moreAccuracy.Checked AndAlso Startup.config.travelTimerSleepInterval = 0)
+        loaded.Close()
     End Sub
 
     ' Startup.loadFile, which hands the loaded object back through its ByRef parameter.

@@ -69,10 +69,10 @@ Public Class ScreenTests
         Return city
     End Function
 
-    ' A zone forecast issued now (24-hour time with AM, which the parser keeps as is) for today,
-    ' tonight and the next four days and nights; day d after today is sky(d) with highs 40 + d.
-    Private Shared Sub zoneForecast(ByVal sky As String(), ByVal expiresInHours As Integer)
-        Dim text As String = Now.ToString("HHmm ""AM EST"" ddd MMM d yyyy", inv).ToUpper() & vbLf & _
+    ' A zone forecast issued now, or at the time given, for today, tonight and the next four days
+    ' and nights; day d after today is sky(d) with highs 40 + d.
+    Private Shared Sub zoneForecast(ByVal sky As String(), ByVal expiresInHours As Integer, Optional ByVal issued As Date = Nothing)
+        Dim text As String = If(issued = Nothing, Now, issued).ToString("hmm tt ""EST"" ddd MMM d yyyy", inv).ToUpper() & vbLf & _
             "Expires:" & Now.ToUniversalTime().AddHours(expiresInHours).ToString("yyyyMMddHHmm", inv) & ";" & vbLf & _
             ".TODAY...SUNNY. HIGHS AROUND 50." & vbLf & ".TONIGHT...CLEAR. LOWS AROUND 30." & vbLf
         For d As Integer = 1 To 4
@@ -171,6 +171,31 @@ Public Class ScreenTests
             Assert.True(inked(screen, 65, 145, 670, 350))
         Next
         Assert.True(win.parsingErrors)
+    End Sub
+
+    <Fact>
+    Public Sub ZoneForecastHeaderAtMidnightOrAheadOfNow()
+        Dim sky As String() = {"", "SUNNY.", "SUNNY.", "SUNNY.", "SUNNY."}
+        zoneForecast(sky, 6, Today.AddMinutes(5))
+        Assert.Equal(Today.AddMinutes(5), New WeatherForecastData("IL", "050").LocalIssueTime)
+        ' A header more than half an hour ahead holds no good data yet.
+        zoneForecast(sky, 6, Now.AddHours(2))
+        Assert.True(New WeatherForecastData("IL", "050").badData())
+    End Sub
+
+    <Fact>
+    Public Sub TravelForecastShowsFewerThanFiveCities()
+        zoneForecast({"", "CLOUDY.", "RAIN.", "SNOW.", "SUNNY."}, 6)
+        Startup.config.travelCities = New CityCollection(24)
+        For Each name As String In {"Springfield", "Peoria", "Decatur"}
+            Dim city As New CityClass(name, "IL", "050")
+            city.populateForecastData()
+            Startup.config.travelCities.addCity(city)
+        Next
+        show("TF")
+        ' Each row is a name panel, an icon box and a temperature panel on the cities panel.
+        Dim rows As Control = win.Controls.OfType(Of Panel).Single(Function(p) p.Top = 141 AndAlso p.Height = 365)
+        Assert.Equal(9, rows.Controls.Count)
     End Sub
 
     <Fact>

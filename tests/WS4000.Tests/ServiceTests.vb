@@ -138,6 +138,9 @@ Public Class ServiceTests
             Startup.forceUpdate = False
         End Try
         Assert.True(Startup.config.currentRadar.isCurrent() AndAlso Startup.config.localRadar.isCurrent())
+        Startup.forceUpdate = True
+        Assert.True(Startup.chosenProfile().Segments.objExists(New SegmentInfo("Extended Forecast")))
+        Startup.forceUpdate = False
         Assert.True(IO.File.Exists(Startup.configFile))
     End Sub
 
@@ -163,6 +166,8 @@ Public Class ServiceTests
         Assert.Equal(400, report("1 1/2SM BR FEW004 BKN020").Ceiling)
         Assert.Equal(200, report("1/4SM FG VV002").Ceiling)
         Assert.Equal(-1, report("10SM CLR").Ceiling)
+        ' Thunder overhead turns any precipitation into its thunder form.
+        Assert.Equal("Snow with Thunder", report("1SM SN TSVS OVC010").Conditions)
     End Sub
 
     <Fact>
@@ -170,6 +175,19 @@ Public Class ServiceTests
         Assert.Equal("R", New WeatherReport("KMSP").BarometerTrend)
         Assert.Equal("F", New WeatherReport("KFSD").BarometerTrend)
         Assert.Equal("S", New WeatherReport("KORD").BarometerTrend)
+        Assert.Equal("R", CType(New WeatherReport("KMSP").Clone(), WeatherReport).BarometerTrend)
+    End Sub
+
+    <Fact>
+    Public Sub PrecipitationReadsTheSameUnderACommaDecimalCulture()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim inches As Double = New PrecipInfo("KMSP").PrecipValue
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.Equal(inches, New PrecipInfo("KMSP").PrecipValue)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>
@@ -185,6 +203,7 @@ Public Class ServiceTests
         Dim issue As Date = f.LocalIssueTime
         Dim evening As Boolean = f.eveningIssue()
         Assert.False(f.badData())
+        Assert.False(CType(f.Clone(), WeatherForecastData).badData())
         Assert.True(f.warningsIssued())
         Assert.StartsWith(If(evening, "TONIGHT...", "TODAY..."), f.getForecastText(1))
         Assert.StartsWith(issue.AddDays(1).DayOfWeek.ToString().ToUpper() & "...", f.getForecastText(If(evening, 2, 3)))

@@ -4,8 +4,9 @@ Imports WS4000.Org.Mentalis.Multimedia
 Public Class SoundTests
     <Fact>
     Public Sub SoundFilePlaysStopsAndReportsLengthAndVolume()
-        ' A crash sound written out from its embedded resource, as FatalError.playBomb does.
-        Dim file As String = Path.GetTempFileName()
+        ' A crash sound written out from its embedded resource, as FatalError.playBomb does, to a
+        ' path with a space.
+        Dim file As String = Path.Combine(Path.GetTempPath(), "crash sound.wav")
         Using f As FileStream = IO.File.Create(file)
             Startup.getResource("crash0.wav").CopyTo(f)
         End Using

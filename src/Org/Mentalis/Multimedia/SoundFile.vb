@@ -13,7 +13,7 @@ Public Class SoundFile
 
     Protected Overrides Function GetOpenString() As String
         ' The alias is the name later MCI commands use for this file.
-        Return "OPEN " & File & " TYPE MPEGVideo ALIAS " & AliasName
+        Return "OPEN """ & File & """ TYPE MPEGVideo ALIAS " & AliasName
     End Function
 
 End Class
