@@ -174,6 +174,21 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub LoopingFlavorEndsInTheStatusScreenWhenItsSongFailedToLoad()
+        zoneForecast({"", "CLOUDY.", "RAIN.", "SNOW.", "SUNNY."}, 6)
+        Startup.config.homeCity = New CityClass("Springfield", "IL", "050")
+        Startup.config.homeCity.populateForecastData()
+        Startup.config.loopLF = True
+        Startup.config.playSong = New Song(Path.Combine(Path.GetTempPath(), "no-such-song.mp3"))
+        show("EF")
+        ' The flavor's one segment is over: the status screen shows while the update runs.
+        Dialogs.CallPrivate(GetType(EmulatorWindow), win, "nextSegment")
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        CType(GetType(EmulatorWindow).GetField("updater", flags).GetValue(win), UpdateClass).Abort()
+        Assert.IsType(Of StatusSegment)(GetType(EmulatorWindow).GetField("currentSegment", flags).GetValue(win))
+    End Sub
+
+    <Fact>
     Public Sub ZoneForecastHeaderAtMidnightOrAheadOfNow()
         Dim sky As String() = {"", "SUNNY.", "SUNNY.", "SUNNY.", "SUNNY."}
         zoneForecast(sky, 6, Today.AddMinutes(5))
