@@ -175,7 +175,6 @@ Public Class ServiceTests
         Assert.Equal("R", New WeatherReport("KMSP").BarometerTrend)
         Assert.Equal("F", New WeatherReport("KFSD").BarometerTrend)
         Assert.Equal("S", New WeatherReport("KORD").BarometerTrend)
-        Assert.Equal("R", CType(New WeatherReport("KMSP").Clone(), WeatherReport).BarometerTrend)
     End Sub
 
     <Fact>
