@@ -27,7 +27,10 @@ Public Class StatusSegment
         g.Dispose()
 
 
+        ' The frame replaced here is the previous segment's own copy, so it is released.
+        Dim old As Image = eWin.mainPanel.BackgroundImage
         eWin.mainPanel.BackgroundImage = b
+        If Not old Is Nothing Then old.Dispose()
         ' The clock is turned on once the finished frame is in place.
         eWin.clockOn = True
 
