@@ -46,20 +46,23 @@ ByVal dwDuration As Integer) As Integer
 
     Private Sub playBomb()
         ' The sound is copied to Startup.crashFile because SoundFile opens it by path, and the
-        ' file is deleted once playback ends.
-        Using f As New System.IO.FileStream(Startup.crashFile, IO.FileMode.Create), b As System.IO.Stream = Startup.getResource(Me.soundFile)
-            Dim buff() As Byte
-            ReDim buff((b.Length - 1))
-            b.Read(buff, 0, buff.Length)
-            f.Write(buff, 0, buff.Length)
-        End Using
-        bomb = New Org.Mentalis.Multimedia.SoundFile(Startup.crashFile)
-        bomb.Play()
-        ' Waits for the sound's length plus 100 so that Dispose and the delete do not cut it
-        ' short. Only bombThd sleeps here.
-        System.Threading.Thread.Sleep(bomb.Length + 100)
-        bomb.Dispose()
-        System.IO.File.Delete(Startup.crashFile)
+        ' file is deleted once playback ends, or when the dialog's Closing aborts this thread.
+        Try
+            Using f As New System.IO.FileStream(Startup.crashFile, IO.FileMode.Create), b As System.IO.Stream = Startup.getResource(Me.soundFile)
+                Dim buff() As Byte
+                ReDim buff((b.Length - 1))
+                b.Read(buff, 0, buff.Length)
+                f.Write(buff, 0, buff.Length)
+            End Using
+            bomb = New Org.Mentalis.Multimedia.SoundFile(Startup.crashFile)
+            bomb.Play()
+            ' Waits for the sound's length plus 100 so that Dispose and the delete do not cut it
+            ' short. Only bombThd sleeps here.
+            System.Threading.Thread.Sleep(bomb.Length + 100)
+        Finally
+            If Not bomb Is Nothing Then bomb.Dispose()
+            System.IO.File.Delete(Startup.crashFile)
+        End Try
     End Sub
 
     ''' <summary>
@@ -102,12 +105,9 @@ ByVal dwDuration As Integer) As Integer
 
     Private Sub FatalError_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         If Not bombThd Is Nothing Then
-            ' Stops the sound thread if it is still running when the dialog closes, then releases
-            ' the sound and its file.
+            ' Stops the sound thread if it is still running when the dialog closes; playBomb
+            ' then releases the sound and its file.
             bombThd.Abort()
-            bombThd.Join()
-            If Not bomb Is Nothing Then bomb.Dispose()
-            System.IO.File.Delete(Startup.crashFile)
         End If
         ' The silent close of a later FatalError started no sound thread and opens no page.
         If Startup.publicVersion = False AndAlso Not bombThd Is Nothing Then
