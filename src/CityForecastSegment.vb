@@ -11,7 +11,7 @@ Public MustInherit Class CityForecastSegment : Inherits SegmentDisplay
     ''' Uses the latest-issued good forecast to pick which period each city shows. Returns False
     ''' when more than one city has bad data or when no city has good data.
     ''' </summary>
-    Protected Function initializeIndicies(ByRef cities As CityCollection) As Boolean
+    Protected Function initializeIndices(ByRef cities As CityCollection) As Boolean
         Dim ctr As Integer
         Dim checkCity As CityClass
         Dim latestCity As CityClass = Nothing

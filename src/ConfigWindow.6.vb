@@ -96,7 +96,7 @@ Partial Public Class ConfigWindow
 
     Private Sub radarChoose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radarChoose.Click
         Dim x As WS4000.RegionalMap = New WS4000.RegionalMap(True)
-        x.setBackground(radar.lastestRadar)
+        x.setBackground(radar.latestRadar)
         x.Text = "Choose your local radar area"
         x.ShowDialog(Me)
         ' X of -1 means nothing was picked. Saving is then disabled, so only a completed pick
@@ -151,7 +151,7 @@ Partial Public Class ConfigWindow
             ' The radar is stretched to the preview box size whatever its aspect ratio.
             Dim drawer As Graphics = Graphics.FromImage(displayImage)
 
-            drawer.DrawImage(radar.lastestRadar, New Rectangle(0, 0, displayImage.Width, displayImage.Height))
+            drawer.DrawImage(radar.latestRadar, New Rectangle(0, 0, displayImage.Width, displayImage.Height))
             drawer.Dispose()
             Me.radarPreview.BackgroundImage = displayImage
             Me.radarValidate.Enabled = True

@@ -83,7 +83,7 @@ End Class
         Return _images
     End Function
 
-    Public Function lastestRadar() As Image
+    Public Function latestRadar() As Image
         Return _latestImage
     End Function
 

@@ -196,7 +196,7 @@ Public Class RegionalSegment : Inherits CityForecastSegment
             If forecast Then
 
                 ' Runs before chosenDay and cityForecasts are read below.
-                Me.initializeIndicies(Startup.config.regionalCities)
+                Me.initializeIndices(Startup.config.regionalCities)
 
                 Dim r As New RectangleF(200, 38, 304, 44)
                 Startup.drawText(Graphics.FromImage(canvas), "Forecast for", headerFont, r, Brushes.Yellow, tf, True, False)
@@ -428,7 +428,7 @@ Public Class RadarSegment : Inherits SegmentDisplay
                     g.DrawImage(tempImage, New RectangleF(CSng((radarPanel.Width - tempImage.Width) / 2), CSng((radarPanel.Height - tempImage.Height) / 2), CSng(tempImage.Width), CSng(tempImage.Height)), tempImage.GetBounds(GraphicsUnit.Pixel), GraphicsUnit.Pixel)
                 Else
                     ' Crops a 550x340 region at radarX, radarY and stretches it to fill the panel.
-                    g.DrawImage(Startup.config.currentRadar.lastestRadar, New Rectangle(0, 0, im.Width, im.Height), New RectangleF(CType(Startup.config.radarX, Single), CType(Startup.config.radarY, Single), 550, 340), GraphicsUnit.Pixel)
+                    g.DrawImage(Startup.config.currentRadar.latestRadar, New Rectangle(0, 0, im.Width, im.Height), New RectangleF(CType(Startup.config.radarX, Single), CType(Startup.config.radarY, Single), 550, 340), GraphicsUnit.Pixel)
 
                 End If
 

@@ -102,7 +102,7 @@ Public Class TravelCitiesForecast
         ' The travel city list and forecasts are read under the config lock because the update
         ' job writes them.
         SyncLock Startup.config
-            successful = initializeIndicies(Startup.config.travelCities)
+            successful = initializeIndices(Startup.config.travelCities)
 
             tray = Graphics.FromImage(screen)
             drawText(tray, "For " & chosenDay, displayFont, New RectangleF(191, 65, 304, 44), Brushes.Yellow, justify, False, False)

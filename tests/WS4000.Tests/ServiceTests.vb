@@ -147,7 +147,7 @@ Public Class ServiceTests
     <Fact>
     Public Sub RadarDownloadsAKnownStationAndRefusesAnUnknownOne()
         Dim radar As New RadarData("KMPX")
-        Assert.True(radar.isCurrent() AndAlso radar.lastestRadar IsNot Nothing)
+        Assert.True(radar.isCurrent() AndAlso radar.latestRadar IsNot Nothing)
         Assert.Contains("404", Assert.Throws(Of RadarException)(Function() New RadarData("KXYZ")).Message)
     End Sub
 
