@@ -57,14 +57,14 @@ End Class
         Me.state = state
         Me.place = place
         startYear = Now.Year
-        Dim ctr4 As Integer
+        Dim yearOffset As Integer
         ' The array is 6 years by 12 months by 31 days. Dates a month does not have keep the
         ' default DateTime.
         ReDim data(5, 11, 30)
 
         'here, we call the web page
         Dim text As String
-        Dim x As WebDownload
+        Dim dl As WebDownload
 
         ' A row is a two-digit day followed by twelve "hhmm hhmm" month columns. Columns that may
         ' be blank (nine spaces) are optional, so capture group k is always month k.
@@ -78,18 +78,18 @@ End Class
         Dim begin As DateTime
         Dim endTime As DateTime
 
-        For ctr4 = 0 To 5
+        For yearOffset = 0 To 5
             ' A 2 second wait before each request means a full load takes at least 12 seconds.
             System.Threading.Thread.Sleep(2000)
-            x = New WebDownload("http://aa.usno.navy.mil/cgi-bin/aa_rstablew.pl" & "?FFX=1&xxy=" & CStr(startYear + ctr4) & _
+            dl = New WebDownload("http://aa.usno.navy.mil/cgi-bin/aa_rstablew.pl" & "?FFX=1&xxy=" & CStr(startYear + yearOffset) & _
                                    "&type=" & CType(which, String) & "&st=" & state & "&place=" & place & "&ZZZ=END")
-            x.download(False)
+            dl.download(False)
 
-            If x.succeeded() <> True Then
-                Throw New AstException(x.FailEx.Message)
+            If dl.succeeded() <> True Then
+                Throw New AstException(dl.FailEx.Message)
             End If
 
-            text = x.Reply
+            text = dl.Reply
 
             If Regex.Match(text, "^Unable to find location", RegexOptions.Multiline).Success Then
                 Throw New AstException("Invalid location specified.")
@@ -121,15 +121,15 @@ End Class
                         ' end time. For example, "0712 1745" gives 07:12 and 17:45.
                         h = findTime.Match(matches(ctr).Groups(ctr2 + 1).ToString.Split((" "))(0)).Groups(1).ToString
                         m = findTime.Match(matches(ctr).Groups(ctr2 + 1).ToString.Split((" "))(0)).Groups(2).ToString
-                        begin = New DateTime(startYear + ctr4, ctr2 + 1, ctr + 1, h, m, 0)
+                        begin = New DateTime(startYear + yearOffset, ctr2 + 1, ctr + 1, h, m, 0)
                         temp._begin = begin
 
                         h = findTime.Match(matches(ctr).Groups(ctr2 + 1).ToString.Split((" "))(1)).Groups(1).ToString
                         m = findTime.Match(matches(ctr).Groups(ctr2 + 1).ToString.Split((" "))(1)).Groups(2).ToString
-                        endTime = New DateTime(startYear + ctr4, ctr2 + 1, ctr + 1, h, m, 0)
+                        endTime = New DateTime(startYear + yearOffset, ctr2 + 1, ctr + 1, h, m, 0)
 
                         temp._end = endTime
-                        data(ctr4, ctr2, ctr) = temp
+                        data(yearOffset, ctr2, ctr) = temp
                     End If
                 Next
             Next

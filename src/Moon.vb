@@ -86,14 +86,10 @@ Public Class MoonData
     ''' </summary>
     Public Function getPhases() As MoonPhase()
         Dim ret(3) As MoonPhase
-        Dim mp1 As New MoonPhase("New", getNextPhaseTime(_new))
-        Dim mp2 As New MoonPhase("First", getNextPhaseTime(_first))
-        Dim mp3 As New MoonPhase("Full", getNextPhaseTime(_full))
-        Dim mp4 As New MoonPhase("Last", getNextPhaseTime(_last))
-        ret(0) = mp1
-        ret(1) = mp2
-        ret(2) = mp3
-        ret(3) = mp4
+        ret(0) = New MoonPhase("New", getNextPhaseTime(_new))
+        ret(1) = New MoonPhase("First", getNextPhaseTime(_first))
+        ret(2) = New MoonPhase("Full", getNextPhaseTime(_full))
+        ret(3) = New MoonPhase("Last", getNextPhaseTime(_last))
         Array.Sort(ret)
         Return ret
     End Function
@@ -131,8 +127,7 @@ Public Class MoonPhase
         Return Me.MemberwiseClone
     End Function
     Private Shadows Function MemberwiseClone() As Object
-        Dim copy As New MoonPhase(_phase, _time)
-        Return copy
+        Return New MoonPhase(_phase, _time)
     End Function
     ''' <summary>
     ''' Orders by time only; any other object type throws on the cast.

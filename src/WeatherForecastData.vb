@@ -50,17 +50,17 @@ Public Class WeatherForecastData
         Dim hrsOffset As Integer
         Select Case tz
             Case "A"        'Don't ask me why its "A" or militry time.  NWS must like the letters of the alphabet
-                hrsOffset = -4
+                hrsOffset = AstronomicalData.PlaceTimeZone.Atlantic
             Case "E"
-                hrsOffset = -5
+                hrsOffset = AstronomicalData.PlaceTimeZone.Eastern
             Case "C"
-                hrsOffset = -6
+                hrsOffset = AstronomicalData.PlaceTimeZone.Central
             Case "M"
-                hrsOffset = -7
+                hrsOffset = AstronomicalData.PlaceTimeZone.Mountain
             Case "P"
-                hrsOffset = -8
+                hrsOffset = AstronomicalData.PlaceTimeZone.Pacific
             Case "H"
-                hrsOffset = -10
+                hrsOffset = AstronomicalData.PlaceTimeZone.Hawaii
             Case Else
                 ' The header pattern lets only these six letters through.
                 Throw New ArgumentException("The specified timezone parameter (" & tz & ") is invalid." & zoneInfo)
@@ -132,7 +132,7 @@ Public Class WeatherForecastData
         matchHeaderRegex = headerRegex.Match(foreCastStr)
         Dim hour, min As Integer
         Dim ampm, tzone, month As String
-        Dim hoursOffset, daylightOffset, day, year As Integer
+        Dim hoursOffset, isDaylight, day, year As Integer
         'Group 1, 2, 3: time
         'Group 4: time zone e.g., E
         'Group 5: S=standard, D=daylight
@@ -146,7 +146,7 @@ Public Class WeatherForecastData
             tzone = matchHeaderRegex.Groups(4).ToString
             ' Stored in an Integer, so True becomes -1 and False 0; issueTimeZone reads any
             ' non-zero value as daylight time.
-            daylightOffset = If(matchHeaderRegex.Groups(5).ToString = "D", True, False)
+            isDaylight = (matchHeaderRegex.Groups(5).ToString = "D")
             month = (matchHeaderRegex.Groups(6).ToString)
             day = matchHeaderRegex.Groups(7).ToString
             year = matchHeaderRegex.Groups(8).ToString
@@ -158,7 +158,7 @@ Public Class WeatherForecastData
                 hour = 0
             End If
             ' Example: EDT gives -5 + 1 = -4 hours from UTC.
-            hoursOffset = issueTimeZone(tzone, daylightOffset)
+            hoursOffset = issueTimeZone(tzone, isDaylight)
             ' Hours added to the header time: Startup.getTimeZone minus the header's offset, so
             ' equal offsets add nothing.
             Dim addHours As Integer = Startup.getTimeZone - hoursOffset
@@ -192,17 +192,17 @@ Public Class WeatherForecastData
 
         'Match and extact all the warnings/advisories/statements/watch etc..
         Dim bulletinRegex As Regex = New Regex("^\.{3}(.+?)\.{3}$", RegexOptions.Singleline + RegexOptions.Multiline)
-        Dim matchListOfBulk As MatchCollection = bulletinRegex.Matches(foreCastStr)
+        Dim bulletinMatches As MatchCollection = bulletinRegex.Matches(foreCastStr)
         If bulletinRegex.Match(foreCastStr).Success Then
             'Code to format the text of the warnings to a display friendly format that fits on the LCD screen of the WS4000
-            ReDim warnings(matchListOfBulk.Count - 1)
+            ReDim warnings(bulletinMatches.Count - 1)
             Dim tmpWrn, tmpLine As String
             Dim bulletinWordArr() As String
             Dim numExtraLines As Integer = 0
-            For i As Integer = 0 To matchListOfBulk.Count - 1
+            For i As Integer = 0 To bulletinMatches.Count - 1
                 tmpWrn = ""
                 tmpLine = ""
-                Dim bulletinStr As String = matchListOfBulk(i).Groups(1).ToString
+                Dim bulletinStr As String = bulletinMatches(i).Groups(1).ToString
                 ' Line feeds become spaces so the wrap below can reflow the words.
                 bulletinStr = bulletinStr.Replace(Constants.vbLf, " ")
                 bulletinWordArr = bulletinStr.Split(" ")
@@ -227,12 +227,12 @@ Public Class WeatherForecastData
         'First we extract each and every forecast into an array of forecasts (one forecast per period).
         'We also keep define an array of the unparsed time "headers" for each period too
         Dim forecastRegex As New Regex("^\.([^\.]+?)\.{3}(.+?)((?=^^&&)|(?=^\.[A-Z])|(?=^^\$\$))", RegexOptions.Multiline + RegexOptions.Singleline)
-        Dim matchListOfMatches As MatchCollection = forecastRegex.Matches(foreCastStr)
+        Dim periodMatches As MatchCollection = forecastRegex.Matches(foreCastStr)
         If forecastRegex.Match(foreCastStr).Success Then
-            ReDim forecasts(matchListOfMatches.Count - 1), forecastsDays(matchListOfMatches.Count - 1)
-            For i As Integer = 0 To matchListOfMatches.Count - 1
-                forecastsDays(i) = matchListOfMatches(i).Groups(1).ToString
-                Dim periodString As String = matchListOfMatches(i).Groups(2).ToString
+            ReDim forecasts(periodMatches.Count - 1), forecastsDays(periodMatches.Count - 1)
+            For i As Integer = 0 To periodMatches.Count - 1
+                forecastsDays(i) = periodMatches(i).Groups(1).ToString
+                Dim periodString As String = periodMatches(i).Groups(2).ToString
                 'Clean up the forecast for this period
                 periodString = Regex.Replace(periodString, "\r\n", " ")
                 periodString = Regex.Replace(periodString, "\r", " ")
@@ -356,29 +356,29 @@ Public Class WeatherForecastData
 
     'Copies the attributes of the current class and returns a replica (Implements ICloneable)
     Private Function MemberwiseClone() As Object
-        Dim newCity As New WeatherForecastData()
+        Dim copy As New WeatherForecastData()
         'To make it simple, copy properties and attributes that default .NET cloning cant handle by itself
-        newCity.expireTime = Me.expireTime
-        newCity.issueTime = Me.issueTime
-        newCity.issueTimeUTC = Me.issueTimeUTC
-        newCity.downloadedTime = Me.downloadedTime
-        ReDim newCity.warnings(warnings.GetUpperBound(0))
+        copy.expireTime = Me.expireTime
+        copy.issueTime = Me.issueTime
+        copy.issueTimeUTC = Me.issueTimeUTC
+        copy.downloadedTime = Me.downloadedTime
+        ReDim copy.warnings(warnings.GetUpperBound(0))
         For i As Integer = 0 To warnings.GetUpperBound(0)
-            newCity.warnings(i) = warnings(i)
+            copy.warnings(i) = warnings(i)
         Next
-        ReDim newCity.forecasts(forecasts.GetUpperBound(0))
+        ReDim copy.forecasts(forecasts.GetUpperBound(0))
         For i As Integer = 0 To forecasts.GetUpperBound(0)
-            newCity.forecasts(i) = forecasts(i)
+            copy.forecasts(i) = forecasts(i)
         Next
-        ReDim newCity.forecastsDays(forecastsDays.GetUpperBound(0))
+        ReDim copy.forecastsDays(forecastsDays.GetUpperBound(0))
         For i As Integer = 0 To forecastsDays.GetUpperBound(0)
-            newCity.forecastsDays(i) = forecastsDays(i)
+            copy.forecastsDays(i) = forecastsDays(i)
         Next
-        newCity.today = today
-        newCity.state = state
-        newCity.zone = zone
-        newCity.failed = failed
-        Return newCity
+        copy.today = today
+        copy.state = state
+        copy.zone = zone
+        copy.failed = failed
+        Return copy
     End Function
 
     'Returns true if the forecast contains any warnings
@@ -438,9 +438,7 @@ Public Class WeatherForecastData
     Public Function extendedForecast() As WeatherForecast()
         Dim firstActualDayNum, curDayAhead As Integer
         Dim curDayName As String
-        ' This local array hides the forecasts field; the period text is reached through
-        ' getForecast, not through this array.
-        Dim forecasts(2) As WeatherForecast
+        Dim extended(2) As WeatherForecast
         firstActualDayNum = 2
         Dim startAt As Integer
         ' An evening issue moves the first extended period from 5 to 4; startAt then advances 2
@@ -462,13 +460,13 @@ Public Class WeatherForecastData
             If curDayAhead > 14 Then
                 curDayAhead = curDayAhead - 14
             End If
-            curDayName = dayNum(curDayAhead)
-            forecasts(i) = getForecast(startAt)
-            forecasts(i).Day = curDayName
+            curDayName = dayName(curDayAhead)
+            extended(i) = getForecast(startAt)
+            extended(i).Day = curDayName
             startAt += 2
             curDayAhead += 2
         Next
-        Return forecasts
+        Return extended
     End Function
 
     'Returns just the header of a forecast (ex. .FORECAST TONIGHT...) Does not parse into peroid, temp, wx code
@@ -490,7 +488,6 @@ Public Class WeatherForecastData
         Dim curHdr As String
         Dim dayRegex As Regex
         Dim isDay, isNight As Boolean
-        Dim fc As WeatherForecast
         'End variable declarations
         curPeriodStr = getForecastText(period)
         curHdr = getHeader(curPeriodStr)
@@ -558,8 +555,7 @@ Public Class WeatherForecastData
             End If
         End If
 
-        fc = New WeatherForecast(hiTemp, loTemp, wx(0), wx(1))
-        Return fc
+        Return New WeatherForecast(hiTemp, loTemp, wx(0), wx(1))
     End Function
 
     'Turns a string represending an english word for a number into its numerical value
@@ -594,7 +590,6 @@ Public Class WeatherForecastData
         Dim nums As Match
         Dim tempStr As String
         Dim temp As Integer
-        Dim qtext As String
         Dim avgTemp As Short
         ' Phrases are tried in order and the first one that yields a number wins.
         For i As Integer = 0 To tmps.Count - 1
@@ -654,8 +649,7 @@ Public Class WeatherForecastData
                 ' the implicit String to Integer conversion.
                 temp = tempStr
                 If quant Then
-                    qtext = nums.Groups(1).ToString
-                    Return quantTemp(qtext, temp)
+                    Return quantTemp(nums.Groups(1).ToString, temp)
                 End If
                 If nums.Groups(3).Success OrElse nums.Groups(2).ToString = "TEENS" Then
                     'Add 5 if teens or "#s" is given as temp
@@ -941,10 +935,9 @@ Public Class WeatherForecastData
     Public Function getForecastText(ByVal period As Integer) As String
         Dim firstNamedDayIndx As Integer
         Dim dayRegex As String
-        Dim curMatchStr As String
         Dim rngDayRegex As Regex
         Dim dayMatch As Match
-        Dim fromDay, toDayNum, curDay, curPeriod As Integer
+        Dim fromDay, toDayNum, spanEnd As Integer
         Dim fromDayStr, toDayStr As String
 
         ' Callers number periods from 1; from here period is a 0-based index into forecastsDays.
@@ -976,8 +969,7 @@ Public Class WeatherForecastData
         End If
 
         For i As Integer = firstNamedDayIndx To forecastsDays.GetUpperBound(0)
-            curMatchStr = forecastsDays(i)
-            dayMatch = rngDayRegex.Match(curMatchStr)
+            dayMatch = rngDayRegex.Match(forecastsDays(i))
             If dayMatch.Success Then
                 fromDayStr = dayMatch.Groups(1).ToString
                 toDayStr = dayMatch.Groups(2).ToString
@@ -985,7 +977,6 @@ Public Class WeatherForecastData
                     failed = True
                     Throw New ForecastException("Unable to determine day span in through period: " & dayMatch.ToString & zoneInfo())
                 End If
-                curPeriod = i
                 toDayNum = dayNum(toDayStr)
                 fromDay = dayNum(fromDayStr)
                 If toDayNum < fromDay Then
@@ -996,17 +987,17 @@ Public Class WeatherForecastData
                 ' Each numbered slot in the span counts as one period, so WEDNESDAY THROUGH FRIDAY
                 ' (5 to 9) serves periods i through i+4: Wednesday, Wednesday night, Thursday,
                 ' Thursday night and Friday.
-                curDay = i + (toDayNum - fromDay)
-                'If the curDay the "week" that crosses over weeks, ie
+                spanEnd = i + (toDayNum - fromDay)
+                'If the spanEnd the "week" that crosses over weeks, ie
                 'WED THOUGH SUN
                 'and its SAT or SUN during THURS
                 'then true
-                If (period >= curPeriod) AndAlso (period <= curDay) Then
+                If (period >= i) AndAlso (period <= spanEnd) Then
                     Return (forecastsDays(i) & "..." & forecasts(i))
                 End If
                 ' Shift the requested period back by the extra slots this span used, so later
                 ' headers still line up with their array index.
-                period -= (curDay - i)
+                period -= (spanEnd - i)
             ElseIf period = i Then
                 Return (forecastsDays(i) & "..." & forecasts(i))
             End If
@@ -1026,7 +1017,7 @@ Public Class WeatherForecastData
 
 
     'Converts a numerical day value back to the name of the day, where monday has a value of 1, tuesday 3...
-    Private Function dayNum(ByVal day As Integer) As String
+    Private Function dayName(ByVal day As Integer) As String
         ' Only odd values, the daytime slots, have a name; night slots, 0 and anything past 14
         ' give an empty string.
         Select Case day
@@ -1049,7 +1040,7 @@ Public Class WeatherForecastData
         Dim mon, tues, wed, thurs, fri, sat, sun As Regex
         Dim matchedDay As Regex
         Dim spcDays As String = "(?: AND| THRU| THROUGH)?\b"
-        Dim relToToday As Integer = 0
+        Dim daySlot As Integer = 0
         mon = New Regex("\bMONDAY( NIGHT)?" & spcDays)
         tues = New Regex("\bTUESDAY( NIGHT)?" & spcDays)
         wed = New Regex("\bWEDNESDAY( NIGHT)?" & spcDays)
@@ -1061,8 +1052,8 @@ Public Class WeatherForecastData
         Dim christ As New Regex("\bCHRISTMAS(?: DAY)?" & spcDays)
         Dim christEve As New Regex("\bCHRISTMAS EVE" & spcDays)
         Dim thanksgiv As New Regex("\bTHANKSGIVING(?: DAY)?" & spcDays)
-        Dim ldo As New Regex("\bNEW YEARS DAY" & spcDays)
-        Dim ldoEve As New Regex("\bNEW YEARS EVE" & spcDays)
+        Dim newYears As New Regex("\bNEW YEARS DAY" & spcDays)
+        Dim newYearsEve As New Regex("\bNEW YEARS EVE" & spcDays)
         Dim independence As New Regex("\b(?:INDEPENDENCE DAY|FOURTH OF JULY)" & spcDays)
         Dim election As New Regex("\bELECTION DAY" & spcDays)
         Dim memorial As New Regex("\bMEMORIAL DAY" & spcDays)
@@ -1075,39 +1066,39 @@ Public Class WeatherForecastData
         ' Each later weekday check overwrites an earlier hit, so text naming two weekdays yields
         ' the later one in Monday to Sunday order: SUNDAY THROUGH TUESDAY gives 13.
         If mon.Match(day).Success Then
-            relToToday = 1
+            daySlot = 1
             matchedDay = mon
         End If
         If tues.Match(day).Success Then
-            relToToday = 3
+            daySlot = 3
             matchedDay = tues
         End If
         If wed.Match(day).Success Then
-            relToToday = 5
+            daySlot = 5
             matchedDay = wed
         End If
         If thurs.Match(day).Success Then
-            relToToday = 7
+            daySlot = 7
             matchedDay = thurs
         End If
         If fri.Match(day).Success Then
-            relToToday = 9
+            daySlot = 9
             matchedDay = fri
         End If
         If sat.Match(day).Success Then
-            relToToday = 11
+            daySlot = 11
             matchedDay = sat
         End If
         If sun.Match(day).Success Then
-            relToToday = 13
+            daySlot = 13
             matchedDay = sun
         End If
-        If relToToday > 0 Then
+        If daySlot > 0 Then
             ' Group 1 is the optional NIGHT, so MONDAY NIGHT gives 2 and SUNDAY NIGHT 14.
             If matchedDay.Match(day).Groups(1).Success Then
-                Return relToToday + 1
+                Return daySlot + 1
             Else
-                Return relToToday
+                Return daySlot
             End If
         Else
             ' Holidays map to a weekday through the current year's calendar. Christmas Eve is
@@ -1121,9 +1112,9 @@ Public Class WeatherForecastData
             ElseIf thanksgiv.Match(day).Success Then
                 'Thanksgiving is always a thursday
                 Return dayNum("THURSDAY")
-            ElseIf ldoEve.Match(day).Success Then
+            ElseIf newYearsEve.Match(day).Success Then
                 Return dayNum(New DateTime(Now.Year, 12, 31).DayOfWeek.ToString)
-            ElseIf ldo.Match(day).Success Then
+            ElseIf newYears.Match(day).Success Then
                 If Now.Month = 1 AndAlso Now.Day = 1 Then
                     'Today is New Year's day, otherwise New Year's Day is next year
                     Return dayNum(New DateTime(Now.Year, 1, 1).DayOfWeek.ToString)

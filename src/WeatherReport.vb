@@ -83,7 +83,6 @@ Public Class WeatherReport
             ' The download time is local. upToDate uses it to space out repeated fetches.
             Me.downloadedTime = Now
             Dim day, year, month, hours, minutes As Integer
-            Dim dateDiff As New TimeSpan(360, 0, 0, 0)
             year = curTime.Year
             month = curTime.Month
             day = Convert.ToInt32(timeMatch.Groups(1).Value)
@@ -127,13 +126,13 @@ Public Class WeatherReport
             Dim windRegex As New Regex("\b(\d{3}|VRB)(\d{1,3})(?:G(\d{2,3}))?KT\b")
             Dim windMatch As Match = windRegex.Match(metar)
             If windMatch.Success Then
-                Dim x As String = windMatch.Groups(1).Value
-                If x = "VRB" Then
+                Dim windDir As String = windMatch.Groups(1).Value
+                If windDir = "VRB" Then
                     ' 400 lies outside the compass range and marks a variable wind for
                     ' WindDirShort and calmWind.
-                    x = 400
+                    windDir = 400
                 End If
-                Me.windDirVar = Convert.ToDouble(x)
+                Me.windDirVar = Convert.ToDouble(windDir)
                 Me.windSpeedVar = toMph(Convert.ToInt32(windMatch.Groups(2).Value))
                 If windMatch.Groups(3).Success Then
                     Me.windGustVar = toMph(Convert.ToInt32(windMatch.Groups(3).Value))
@@ -296,14 +295,14 @@ Public Class WeatherReport
                     metar = reports(1).Groups(1).Value
                     metar = metar.Replace(vbLf, "")
                     metar = metar.Replace(vbCr, "")
-                    Dim w2 As New WeatherReport(stationVar, metar, tmpDate)
+                    Dim earlierReport As New WeatherReport(stationVar, metar, tmpDate)
                     ' The trend is set only when both reports carry a pressure. A higher earlier
                     ' reading means falling (F), a lower one rising (R), and an equal one steady
                     ' (S).
-                    If Not (w2.Barometer.Equals(String.Empty)) AndAlso Not (Me.Barometer.Equals(String.Empty)) Then
-                        If Convert.ToDouble(w2.Barometer) > Convert.ToDouble(Me.Barometer) Then
+                    If Not (earlierReport.Barometer.Equals(String.Empty)) AndAlso Not (Me.Barometer.Equals(String.Empty)) Then
+                        If Convert.ToDouble(earlierReport.Barometer) > Convert.ToDouble(Me.Barometer) Then
                             Me.bIndVar = "F"
-                        ElseIf Convert.ToDouble(w2.Barometer) < Convert.ToDouble(Me.Barometer) Then
+                        ElseIf Convert.ToDouble(earlierReport.Barometer) < Convert.ToDouble(Me.Barometer) Then
                             Me.bIndVar = "R"
                         Else
                             Me.bIndVar = "S"
@@ -765,8 +764,8 @@ Public Class WeatherReport
                 ' Uses mph and Fahrenheit. Example: 30F at 20 mph gives 54.39 - 57.72 + 20.71 =
                 ' 17.4, so 17. A calm wind, or one of 1 mph or less, returns the plain
                 ' temperature.
-                Dim irValue As Decimal = 35.74 + 0.6215 * Me.Temperature - 35.74 * Me.WindSpeed ^ 0.16 + 0.4275 * Me.Temperature * Me.WindSpeed ^ 0.16
-                Return Convert.ToInt32(irValue)
+                Dim chillValue As Decimal = 35.74 + 0.6215 * Me.Temperature - 35.74 * Me.WindSpeed ^ 0.16 + 0.4275 * Me.Temperature * Me.WindSpeed ^ 0.16
+                Return Convert.ToInt32(chillValue)
             Else
                 Return Me.Temperature
             End If
@@ -789,8 +788,7 @@ Public Class WeatherReport
     ''' </summary>
     Public ReadOnly Property WindDirTruncated() As String
         Get
-            Dim tmp As String = Me.WindDirShort
-            Select Case tmp
+            Select Case Me.WindDirShort
                 Case "WNW", "NNW"
                     Return "NW"
                 Case "WSW", "SSW"

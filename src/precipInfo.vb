@@ -26,9 +26,9 @@ Public Class PrecipInfo
 			nextDL = nextDL.AddDays(1)
 			lastDL = Now
 			Dim r As New System.Text.RegularExpressions.Regex("\<tr\>\n {0,3}\<td class=""indent""\>Precipitation\<\/td\>.+?\<\/nobr\>\n\<\/td\>\n {0,3}\<\/tr\>", Text.RegularExpressions.RegexOptions.Singleline)
-			Dim msg As String = r.Match(dl.Reply).Value
+			Dim precipRow As String = r.Match(dl.Reply).Value
 			Dim r2 As New System.Text.RegularExpressions.Regex("\<nobr\>\<b\>(\d{1,2}\.\d{1,2})\<\/b\>&nbsp;in\<\/nobr\>")
-			Dim allValues As Text.RegularExpressions.MatchCollection = r2.Matches(msg)
+			Dim allValues As Text.RegularExpressions.MatchCollection = r2.Matches(precipRow)
 			' The fourth inch value in the Precipitation row is used; fewer than four matches
 			' leave 0.
 			If allValues.Count > 3 Then
