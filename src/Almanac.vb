@@ -21,8 +21,6 @@ Public Class Almanac : Inherits SegmentDisplay
     End Sub
 
     Public Overrides Sub display()
-        Dim x As DateTime
-
         eWin.mainPanel.Height = 505
         eWin.mainPanel.Location = New Point(0, 0)
         background = getBackAlmanac(eWin.mainPanel.Width, eWin.mainPanel.Height)
@@ -31,14 +29,14 @@ Public Class Almanac : Inherits SegmentDisplay
         Dim backImage As Image = New Bitmap(background)
         Dim StrFormat As New StringFormat
         Dim titleFont As Font = New Font("4000 Monospaced", 28, FontStyle.Regular)
-        Dim font2 As Font = New Font("4000 Monospaced", 28, FontStyle.Regular)
+        Dim textFont As Font = New Font("4000 Monospaced", 28, FontStyle.Regular)
         StrFormat.Alignment = StringAlignment.Near
         drawText(Graphics.FromImage(backImage), "Almanac", titleFont, New RectangleF(191, 46, 350, 44), Brushes.Yellow, StrFormat, True, False)
 
         'draw rise/set headers
         StrFormat.Alignment = StringAlignment.Far
-        drawText(Graphics.FromImage(backImage), "Sunrise:", font2, New RectangleF(65, 150, 170, 44), Brushes.White, StrFormat, False, False)
-        drawText(Graphics.FromImage(backImage), "Sunset:", font2, New RectangleF(65, 185, 170, 44), Brushes.White, StrFormat, False, False)
+        drawText(Graphics.FromImage(backImage), "Sunrise:", textFont, New RectangleF(65, 150, 170, 44), Brushes.White, StrFormat, False, False)
+        drawText(Graphics.FromImage(backImage), "Sunset:", textFont, New RectangleF(65, 185, 170, 44), Brushes.White, StrFormat, False, False)
 
         Dim moonDat() As MoonPhase
 
@@ -53,17 +51,16 @@ Public Class Almanac : Inherits SegmentDisplay
                 StrFormat.Alignment = StringAlignment.Center
                 ' Now is read again on each pass and in the calls below, so a draw that spans
                 ' midnight can mix two dates.
-                x = Now()
-                drawText(Graphics.FromImage(backImage), x.AddDays(ctr2).DayOfWeek.ToString, font2, New RectangleF(210 + ctr2 * 230, 115, 350, 44), Brushes.Yellow, StrFormat, False, False)
+                drawText(Graphics.FromImage(backImage), Now.AddDays(ctr2).DayOfWeek.ToString, textFont, New RectangleF(210 + ctr2 * 230, 115, 350, 44), Brushes.Yellow, StrFormat, False, False)
                 StrFormat.Alignment = StringAlignment.Near
                 'write rises
-                drawText(Graphics.FromImage(backImage), config.homeCity.AstInfo.rises(Now.AddDays(ctr2)).ToShortTimeString.ToLower(), font2, New RectangleF(315 + ctr2 * 230, 150, 150, 44), Brushes.White, StrFormat, False, False)
-                drawText(Graphics.FromImage(backImage), config.homeCity.AstInfo.sets(Now.AddDays(ctr2)).ToShortTimeString.ToLower(), font2, New RectangleF(315 + ctr2 * 230, 185, 150, 44), Brushes.White, StrFormat, False, False)
+                drawText(Graphics.FromImage(backImage), config.homeCity.AstInfo.rises(Now.AddDays(ctr2)).ToShortTimeString.ToLower(), textFont, New RectangleF(315 + ctr2 * 230, 150, 150, 44), Brushes.White, StrFormat, False, False)
+                drawText(Graphics.FromImage(backImage), config.homeCity.AstInfo.sets(Now.AddDays(ctr2)).ToShortTimeString.ToLower(), textFont, New RectangleF(315 + ctr2 * 230, 185, 150, 44), Brushes.White, StrFormat, False, False)
             Next
 
             ' Home city and moon data are read under the config lock. Only the phase array is
             ' carried out, and the boxes are built after the lock is released.
-            drawText(Graphics.FromImage(backImage), "Moon Data:", font2, New RectangleF(71, 233, 350, 44), Brushes.Yellow, StrFormat, False, False)
+            drawText(Graphics.FromImage(backImage), "Moon Data:", textFont, New RectangleF(71, 233, 350, 44), Brushes.Yellow, StrFormat, False, False)
 
             'load up the moon data
             moonDat = config.moon.getPhases()
@@ -97,9 +94,9 @@ Public Class Almanac : Inherits SegmentDisplay
             moons(ctr).Location = New Point(110 + (ctr * (bmp.Width + 20)), 325)
 
             'name of current moon phase
-            drawText(Graphics.FromImage(backImage), moonDat(ctr).phase, font2, New RectangleF(moons(ctr).Location.X, 275, moons(ctr).Width, 44), Brushes.White, StrFormat, False, False)
+            drawText(Graphics.FromImage(backImage), moonDat(ctr).phase, textFont, New RectangleF(moons(ctr).Location.X, 275, moons(ctr).Width, 44), Brushes.White, StrFormat, False, False)
             ' The date label starts 8 pixels above the bottom edge of its box.
-            drawText(Graphics.FromImage(backImage), monthToString(moonDat(ctr).time.Month) & " " & moonDat(ctr).time.Day.ToString, font2, New RectangleF(moons(ctr).Location.X, moons(ctr).Location.Y + moons(ctr).Height - 8, moons(ctr).Width, 44), Brushes.White, StrFormat, False, False)
+            drawText(Graphics.FromImage(backImage), monthToString(moonDat(ctr).time.Month) & " " & moonDat(ctr).time.Day.ToString, textFont, New RectangleF(moons(ctr).Location.X, moons(ctr).Location.Y + moons(ctr).Height - 8, moons(ctr).Width, 44), Brushes.White, StrFormat, False, False)
 
             'display new image in the pictureBox
             repaintBox(moons(ctr), backImage)
@@ -111,7 +108,7 @@ Public Class Almanac : Inherits SegmentDisplay
         repaintBox(eWin.Logo, backImage)
         eWin.mainPanel.BackgroundImage = backImage
         titleFont.Dispose()
-        font2.Dispose()
+        textFont.Dispose()
 
         eWin.clockOn = True
     End Sub

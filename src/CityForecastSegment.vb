@@ -15,7 +15,6 @@ Public MustInherit Class CityForecastSegment : Inherits SegmentDisplay
         Dim ctr As Integer
         Dim checkCity As CityClass
         Dim latestCity As CityClass = Nothing
-        Dim date1 As DateTime
         ReDim cityForecasts(cities.last())
 
         Dim badCount As Integer = 0
@@ -51,8 +50,7 @@ Public MustInherit Class CityForecastSegment : Inherits SegmentDisplay
         If today Then
             chosenDay = latestCity.Forecast.LocalIssueTime.DayOfWeek.ToString()
         Else
-            date1 = latestCity.Forecast.LocalIssueTime.AddDays(1)
-            chosenDay = date1.DayOfWeek.ToString
+            chosenDay = latestCity.Forecast.LocalIssueTime.AddDays(1).DayOfWeek.ToString
         End If
 
         For ctr = 0 To cities.last()

@@ -58,8 +58,7 @@ Imports System.ComponentModel
     ''' strings and an integer, so nothing mutable is shared.
     ''' </summary>
     Private Function MemberwiseClone() As Object
-        Dim info As New SegmentInfo(_name, _key, _duration)
-        Return info
+        Return New SegmentInfo(_name, _key, _duration)
     End Function
 #End Region
 End Class
@@ -168,7 +167,7 @@ Public Class RegionalSegment : Inherits CityForecastSegment
         ' below.
         Dim canvas As Image = New Bitmap(Me.background)
 
-        Dim bgraph As String
+        Dim iconFile As String
         Dim temp As String
         Dim tf As StringFormat
         Dim headerFont, tempFont As Font
@@ -233,28 +232,28 @@ Public Class RegionalSegment : Inherits CityForecastSegment
                 If forecast Then
                     ' Forecast Graphic
                     If Not cityForecasts(i) Is Nothing Then
-                        bgraph = cityForecasts(i).forecastImage
+                        iconFile = cityForecasts(i).forecastImage
                         temp = cityForecasts(i).HighTemp
                     Else
-                        bgraph = ""
+                        iconFile = ""
                     End If
                 Else
                     ' Observation graphic
                     If city.Obs.valid Then
-                        bgraph = Startup.applyDaylight(city.Obs.Image, city)
-                        bgraph += ".gif"
+                        iconFile = Startup.applyDaylight(city.Obs.Image, city)
+                        iconFile += ".gif"
                         temp = city.Obs.Temperature.ToString
                     Else
-                        bgraph = ""
+                        iconFile = ""
                     End If
                 End If
 
                 ' A city with no forecast or an invalid observation gets an empty box and only its
-                ' name. temp is not reset between cities, so an empty bgraph is what skips a
+                ' name. temp is not reset between cities, so an empty iconFile is what skips a
                 ' missing forecast.
-                If bgraph <> "" AndAlso temp <> "" Then
+                If iconFile <> "" AndAlso temp <> "" Then
                     ' Set graphic
-                    condBoxes(i).Image = Startup.getImage(bgraph)
+                    condBoxes(i).Image = Startup.getImage(iconFile)
                     ' Change to right alignment for temperature text
                     tf.Alignment = StringAlignment.Far
 
@@ -428,7 +427,7 @@ Public Class RadarSegment : Inherits SegmentDisplay
                     g.DrawImage(tempImage, New RectangleF(CSng((radarPanel.Width - tempImage.Width) / 2), CSng((radarPanel.Height - tempImage.Height) / 2), CSng(tempImage.Width), CSng(tempImage.Height)), tempImage.GetBounds(GraphicsUnit.Pixel), GraphicsUnit.Pixel)
                 Else
                     ' Crops a 550x340 region at radarX, radarY and stretches it to fill the panel.
-                    g.DrawImage(Startup.config.currentRadar.latestRadar, New Rectangle(0, 0, im.Width, im.Height), New RectangleF(CType(Startup.config.radarX, Single), CType(Startup.config.radarY, Single), 550, 340), GraphicsUnit.Pixel)
+                    g.DrawImage(Startup.config.currentRadar.latestRadar, New Rectangle(0, 0, im.Width, im.Height), New RectangleF(Startup.config.radarX, Startup.config.radarY, 550, 340), GraphicsUnit.Pixel)
 
                 End If
 
@@ -464,7 +463,7 @@ Public Class RadarSegment : Inherits SegmentDisplay
             Dim g As Graphics
             Dim bmp As New Bitmap(radarPanel.Width, radarPanel.Height)
             g = Graphics.FromImage(bmp)
-            g.DrawImage(CType(Startup.config.localRadar.imageCollection.getObj(index), Image), New RectangleF(0, 0, bmp.Width, bmp.Height), New RectangleF(CType(Startup.config.radarX, Single), CType(Startup.config.radarY, Single), 550, 340), GraphicsUnit.Pixel)
+            g.DrawImage(CType(Startup.config.localRadar.imageCollection.getObj(index), Image), New RectangleF(0, 0, bmp.Width, bmp.Height), New RectangleF(Startup.config.radarX, Startup.config.radarY, 550, 340), GraphicsUnit.Pixel)
 
             localRadarImages(index) = bmp
             bmp = Nothing

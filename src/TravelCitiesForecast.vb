@@ -18,7 +18,7 @@ Public Class TravelCitiesForecast
     Private backBrush As Brush = (New Pen(backColor)).Brush
     Private successful As Boolean
 
-    Private LF As SegmentDisplay
+    Private fallbackSegment As SegmentDisplay
 
 
     Public Sub New(ByRef eWin As EmulatorWindow, ByVal interval As Integer)
@@ -58,9 +58,9 @@ Public Class TravelCitiesForecast
         eWin.clockOn = False
         eWin.Logo.Visible = False
         ' Once scrollCities has switched to the fallback segment, the panels and timer are
-        ' already gone. It called segClean before creating LF, so only LF is cleaned here.
-        If Not LF Is Nothing Then
-            LF.cleanUp()
+        ' already gone. It called segClean before creating the fallback, so only that is cleaned here.
+        If Not fallbackSegment Is Nothing Then
+            fallbackSegment.cleanUp()
             eWin.Logo.Visible = True
             Exit Sub
         End If
@@ -110,21 +110,21 @@ Public Class TravelCitiesForecast
 
             Dim highLowTodayText As String ' should be high low
             Dim highLowTomorrowText As String ' should be low high
-            Dim htlx As Integer
+            Dim headerX As Integer
             highLowTodayText = "HIGH LOW"
             highLowTomorrowText = "LOW HIGH"
 
             ' The header order must match TravelCity, which shows the low temperature in the
             ' first column when today is False.
             If today Then
-                htlx = 550
+                headerX = 550
             Else
-                htlx = 560
+                headerX = 560
             End If
 
 
             tray = Graphics.FromImage(screen)
-            drawText(tray, IIf(today, highLowTodayText, highLowTomorrowText), numFont, New RectangleF(htlx, 112, 304, 25), Brushes.Yellow, justify, False, False)
+            drawText(tray, IIf(today, highLowTodayText, highLowTomorrowText), numFont, New RectangleF(headerX, 112, 304, 25), Brushes.Yellow, justify, False, False)
             tray.Dispose()
             numFont.Dispose()
             displayFont.Dispose()
@@ -178,8 +178,8 @@ Public Class TravelCitiesForecast
         ' Failure path: clear this screen and hand over to a 12-second NWS segment.
         If Not successful Then
             segClean()
-            LF = New NWSSegment(eWin, 12000, True)
-            LF.display()
+            fallbackSegment = New NWSSegment(eWin, 12000, True)
+            fallbackSegment.display()
             Exit Sub
         End If
 
@@ -304,8 +304,8 @@ Public Class TravelCitiesForecast
                 cityTray.Dispose()
                 cityImage.Dispose()
 
-                Dim highText As String
-                Dim lowText As String
+                Dim firstColumnText As String
+                Dim secondColumnText As String
 
                 ' Text is right-aligned. The offsets -105 and -20 put the right edges at 115
                 ' and 200 inside the 220-wide panel.
@@ -314,19 +314,19 @@ Public Class TravelCitiesForecast
 
                 ' The tomorrow header reads LOW HIGH, so the first column shows LowTemp.
                 If today Then
-                    highText = forecast.HighTemp
-                    lowText = forecast.LowTemp
+                    firstColumnText = forecast.HighTemp
+                    secondColumnText = forecast.LowTemp
                 Else
-                    highText = forecast.LowTemp
-                    lowText = forecast.HighTemp
+                    firstColumnText = forecast.LowTemp
+                    secondColumnText = forecast.HighTemp
                 End If
 
                 cityTray = Graphics.FromImage(tempPanel.BackgroundImage)
-                drawText(cityTray, highText, cityTempFont, New RectangleF(-105, 10, tempPanel.Width, tempPanel.Height), Brushes.Yellow, justify, False, False)
+                drawText(cityTray, firstColumnText, cityTempFont, New RectangleF(-105, 10, tempPanel.Width, tempPanel.Height), Brushes.Yellow, justify, False, False)
                 cityTray.Dispose()
 
                 cityTray = Graphics.FromImage(tempPanel.BackgroundImage)
-                drawText(cityTray, lowText, cityTempFont, New RectangleF(-20, 10, tempPanel.Width, tempPanel.Height), Brushes.Yellow, justify, False, False)
+                drawText(cityTray, secondColumnText, cityTempFont, New RectangleF(-20, 10, tempPanel.Width, tempPanel.Height), Brushes.Yellow, justify, False, False)
                 cityTray.Dispose()
 
             End If

@@ -211,10 +211,10 @@ Public Class EmulatorWindow
             ' becomes two 5000 ms ticks.
             If segI + 1 <= chosenProfile.Segments.last Then
                 Dim nextSI As SegmentInfo = CType(chosenProfile.Segments.getObj(segI + 1), SegmentInfo)
-                Me.radarNext = If(nextSI.key = "LR", True, False)
+                Me.radarNext = (nextSI.key = "LR")
                 If nextSI.key = "LU" AndAlso Not config.localUpdate.nowcastIsCurrent AndAlso segI + 2 <= chosenProfile.Segments.last Then
                     Dim futureSI As SegmentInfo = CType(chosenProfile.Segments.getObj(segI + 2), SegmentInfo)
-                    Me.radarNext = If(Me.radarNext OrElse futureSI.key = "LR", True, False)
+                    Me.radarNext = Me.radarNext OrElse futureSI.key = "LR"
                 End If
                 If Me.radarNext Then segTimer.Interval /= 2 '// To pass sequential radar frames in time
             End If
@@ -283,7 +283,7 @@ Public Class EmulatorWindow
         Dim clockRect As New RectangleF(0, -4, clockImg.Width, clockImg.Height)
         Dim clockFont As New Font("4000 Compressed", 28)
         Dim sf As New StringFormat
-        sf.Alignment = 2
+        sf.Alignment = StringAlignment.Far
         Dim ct As String = currentTime()
         ' A space pads single-digit hours and days so the text keeps its columns: "1:05:09 PM"
         ' becomes " 1:05:09 PM".
@@ -355,7 +355,7 @@ Public Class EmulatorWindow
         rollOut.Stop()
         If barTimer.Interval <> 4000 Then barTimer.Interval = 4000
         Me.BottomBar.BackgroundImage = New Bitmap(scrollImage)
-        Dim w As String
+        Dim barText As String
         ' Created once. It is a strip in the bar's own blue that covers the new text, and rollOut
         ' slides it right 44 px per tick. Starting at x = 80, it passes 800 after 17 ticks and is
         ' hidden.
@@ -384,31 +384,31 @@ Public Class EmulatorWindow
             ' case 6.
             Select Case barIndex
                 Case 0
-                    w = "Conditions at " & city.getName
-                Case 1 : If city.Obs.valid Then w = city.Obs.Conditions Else w = "No Current Report" : barIndex = -1
+                    barText = "Conditions at " & city.getName
+                Case 1 : If city.Obs.valid Then barText = city.Obs.Conditions Else barText = "No Current Report" : barIndex = -1
                 Case 2
-                    w = "Temp:" & city.Obs.Temperature.ToString.PadLeft(4) & "°F"
+                    barText = "Temp:" & city.Obs.Temperature.ToString.PadLeft(4) & "°F"
                     If city.Obs.windChill Then
-                        w &= "    Wind Chill:" & city.Obs.WindChillValue.ToString.PadLeft(3) & "°F"
+                        barText &= "    Wind Chill:" & city.Obs.WindChillValue.ToString.PadLeft(3) & "°F"
                     ElseIf city.Obs.heatIndex Then
-                        w &= "    Heat Index:" & city.Obs.HeatIndexValue.ToString.PadLeft(3) & "°F"
+                        barText &= "    Heat Index:" & city.Obs.HeatIndexValue.ToString.PadLeft(3) & "°F"
                     End If
-                Case 3 : w = "Humidity:" & city.Obs.Humidity.ToString.PadLeft(4) & "%   Dewpoint:" & city.Obs.Dewpoint.ToString.PadLeft(3) & "°F"
+                Case 3 : barText = "Humidity:" & city.Obs.Humidity.ToString.PadLeft(4) & "%   Dewpoint:" & city.Obs.Dewpoint.ToString.PadLeft(3) & "°F"
                 Case 4 '// Pressure
                     Dim pre As String = city.Obs.BarometerTrend
                     ' With no trend the unit is shown instead, for example "Barometric Pressure:
                     ' 30.01  in.".
                     If pre = String.Empty Then pre = " in."
-                    w = "Barometric Pressure: " & city.Obs.Barometer & " " & pre
+                    barText = "Barometric Pressure: " & city.Obs.Barometer & " " & pre
                 Case 5 '// Wind
                     ' A variable (VRB) direction is shown as calm.
                     If city.Obs.calmWind OrElse city.Obs.WindDirShort = "VRB" Then
-                        w = "Wind: Calm"
+                        barText = "Wind: Calm"
                     Else
                         Dim dir As String = city.Obs.WindDirShort
-                        w = "Wind: " & dir.PadRight(3) & city.Obs.WindSpeed.ToString.PadLeft(3) & " MPH"
+                        barText = "Wind: " & dir.PadRight(3) & city.Obs.WindSpeed.ToString.PadLeft(3) & " MPH"
                         If city.Obs.windGust Then
-                            w &= "  Gusts to" & city.Obs.WindGustSpeed.ToString.PadLeft(4)
+                            barText &= "  Gusts to" & city.Obs.WindGustSpeed.ToString.PadLeft(4)
                         End If
                     End If
                 ' -1 means unlimited. For example, 2500 gives "Ceiling:  2500 ft." and 12000 gives
@@ -421,17 +421,17 @@ Public Class EmulatorWindow
                     Else
                         ceiling = ":" & city.Obs.Ceiling.ToString.PadLeft(5) & " ft."
                     End If
-                    w = "Visib:" & city.Obs.Visibility.PadLeft(4) & " mi. Ceiling" & ceiling
+                    barText = "Visib:" & city.Obs.Visibility.PadLeft(4) & " mi. Ceiling" & ceiling
 
                     If city.PrecipInfo.badData Then barIndex = -1
                 Case 7
                     ' For example, 1.5 becomes " 1.50".
                     Dim pval As New Decimal(city.PrecipInfo.PrecipValue)
-                    w = city.PrecipInfo.Month & " Precipitation:" & pval.ToString("0.00").PadLeft(5) & " in"
+                    barText = city.PrecipInfo.Month & " Precipitation:" & pval.ToString("0.00").PadLeft(5) & " in"
                     barIndex = -1
             End Select
             Dim g As Graphics = Graphics.FromImage(Me.BottomBar.BackgroundImage)
-            drawText(g, w, Me.bottomFont, New RectangleF(84, -4, 740, 44), Brushes.White, bsf, False, False)
+            drawText(g, barText, Me.bottomFont, New RectangleF(84, -4, 740, 44), Brushes.White, bsf, False, False)
         End SyncLock
         barIndex += 1
         rollPanel.Visible = True
