@@ -99,22 +99,22 @@ Public Class CityWizard
 
         ' Case-sensitive, so it relies on the ASOS box forcing upper case. For example, "KSTL"
         ' passes but "KST" does not.
-        Dim reg3 As New System.Text.RegularExpressions.Regex("^[A-Z0-9]{4}$")
+        Dim asosRegex As New System.Text.RegularExpressions.Regex("^[A-Z0-9]{4}$")
 
-        validASOS = (validName() AndAlso reg3.Match(asos.Text).Success())
+        validASOS = (validName() AndAlso asosRegex.Match(asos.Text).Success())
 
         If regional = True Then
             Dim validZone As Boolean
             Dim validState As Boolean
 
-            Dim reg1 As New System.Text.RegularExpressions.Regex("^\d{3}$")
+            Dim zoneRegex As New System.Text.RegularExpressions.Regex("^\d{3}$")
             ' Exactly two capital letters, except that "AK" is refused. This relies on the state
             ' box forcing upper case, since the pattern is case-sensitive.
-            Dim reg2 As New System.Text.RegularExpressions.Regex("^[A-Z]{2}(?<!AK)$")
+            Dim stateRegex As New System.Text.RegularExpressions.Regex("^[A-Z]{2}(?<!AK)$")
 
             ' A bad display name fails the zone check, and so the state check too.
-            validZone = (reg1.Match(zone.Text).Success() AndAlso validDisplayName())
-            validState = (validZone AndAlso reg2.Match(state.Text).Success())
+            validZone = (zoneRegex.Match(zone.Text).Success() AndAlso validDisplayName())
+            validState = (validZone AndAlso stateRegex.Match(state.Text).Success())
 
             ' Only regional cities must also have been placed on the map.
             Return (validASOS AndAlso validZone AndAlso validState AndAlso hasSetLoc)
@@ -129,12 +129,8 @@ Public Class CityWizard
     ' ========================================================================
     Private Sub regionalLocEnableCheck()
 
-        Dim valid As Boolean
-
         ' The map button needs only a valid name and display name, not the ASOS ID, state or zone.
-        valid = (regional AndAlso validDisplayName() AndAlso validName())
-
-        locButton.Enabled = (valid)
+        locButton.Enabled = regional AndAlso validDisplayName() AndAlso validName()
 
     End Sub
 

@@ -17,7 +17,7 @@ Partial Public Class ConfigWindow
     Private WithEvents updateLink, dlLink, infoLink As XPLink
 
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ConfigWindow_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         activePanel = StartupPanel
         If Not publicVersion Then
             Dim latestV As String = latestVersion()
@@ -100,7 +100,7 @@ Partial Public Class ConfigWindow
 
         btnLogoClr.Enabled = Not config.logo Is Nothing
 
-        loading = True
+        firstPaintPending = True
     End Sub
    
 #Region "Launch"
@@ -126,23 +126,23 @@ Partial Public Class ConfigWindow
         ' The form is hidden while the update dialog runs and is shown again only if the emulator
         ' is not started.
         Me.Hide()
-        Dim runEmu As Boolean
+        Dim shouldRun As Boolean
 
         Dim uw As New UpdateWindow()
         uw.ShowDialog()
 
         ' When runOnStartup is set, the emulator starts even if the update failed, without asking.
-        runEmu = (uw.updateSucceeded OrElse config.runOnStartup)
-        If Not runEmu AndAlso Not uw.exceptionRaised Then
+        shouldRun = (uw.updateSucceeded OrElse config.runOnStartup)
+        If Not shouldRun AndAlso Not uw.exceptionRaised Then
             Dim mbr As System.Windows.Forms.DialogResult
 
             mbr = MessageBox.Show("The updating process did not complete. Do you want to run the emulator anyway?", "Updating unsuccessful", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
-            runEmu = (mbr = System.Windows.Forms.DialogResult.Yes)
+            shouldRun = (mbr = System.Windows.Forms.DialogResult.Yes)
         End If
 
         ' If the update window raised an exception, neither branch runs, so this form stays
         ' hidden.
-        If runEmu AndAlso Not uw.exceptionRaised Then
+        If shouldRun AndAlso Not uw.exceptionRaised Then
             ' The config is written before the emulator window is created, so the saved file
             ' matches what is being run.
             writeFile(configFile, config)
@@ -315,14 +315,14 @@ Partial Public Class ConfigWindow
     End Sub
 
     Public Sub validateDone()
-        resetS()
+        resetAfterValidation()
     End Sub
 
     Public Sub validateMsgBox(ByVal msg As String, ByVal caption As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon)
         MessageBox.Show(msg, caption, buttons, icon)
     End Sub
 
-    Public Sub resetS()
+    Public Sub resetAfterValidation()
         ProgressBar1.Value = 0
         ProgressBar1.Visible = False
         ' This restarts the cleanup timer that was stopped when validation began.
@@ -546,7 +546,7 @@ Partial Public Class ConfigWindow
 
 
         ' The timer is stopped so progress messages are not cleared mid-validation. The controls
-        ' stay disabled until the "done" message calls resetS.
+        ' stay disabled until the "done" message calls resetAfterValidation.
         statusBarCleanup.Stop()
         controlsEnabled = False
 
@@ -574,34 +574,34 @@ Partial Public Class ConfigWindow
     End Sub
 
     Private Function getMap(ByRef regionalMapList As System.Windows.Forms.ComboBox) As Image
-        Dim l As String
+        Dim regionCode As String
         ' The case order must match the order of the items in the list. An index outside 0 to 10
-        ' leaves l unset.
+        ' leaves regionCode unset.
         Select Case regionalMapList.SelectedIndex
             Case 0
-                l = "ne"
+                regionCode = "ne"
             Case 1
-                l = "ec"
+                regionCode = "ec"
             Case 2
-                l = "se"
+                regionCode = "se"
             Case 3
-                l = "mw"
+                regionCode = "mw"
             Case 4
-                l = "nc"
+                regionCode = "nc"
             Case 5
-                l = "sc"
+                regionCode = "sc"
             Case 6
-                l = "nw"
+                regionCode = "nw"
             Case 7
-                l = "wc"
+                regionCode = "wc"
             Case 8
-                l = "sw"
+                regionCode = "sw"
             Case 9
-                l = "pr"
+                regionCode = "pr"
             Case 10
-                l = "hi"
+                regionCode = "hi"
         End Select
-        Return getImage("regional" & l & ".jpg")
+        Return getImage("regional" & regionCode & ".jpg")
 
     End Function
 
@@ -633,11 +633,11 @@ Partial Public Class ConfigWindow
         Dim currCity As CityClass = CType(selectedRCity.Clone(), CityClass)
 
         Dim cw As New CityWizard(True)
-        Dim temp As CityCollection = CType(regionalCities.Clone(), CityCollection)
-        temp.removeCity(currCity)
+        Dim otherCities As CityCollection = CType(regionalCities.Clone(), CityCollection)
+        otherCities.removeCity(currCity)
 
         cw.Text = "Edit Regional City - " & currCity.listBoxText()
-        cw.regionalCities = temp
+        cw.regionalCities = otherCities
         cw.StartPosition = FormStartPosition.CenterParent
         cw.City = currCity
         cw.ShowDialog()

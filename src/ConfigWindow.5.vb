@@ -62,15 +62,15 @@ Partial Public Class ConfigWindow
       controlsEnabled = False
       If regionList.SelectedItem Is Nothing Then
          MessageBox.Show("You need to setup your regional map before attempting to validate/save data. Follow the directions in the regional map box.", "Regional map not configured", MessageBoxButtons.OK, MessageBoxIcon.Error)
-         resetS()
+         resetAfterValidation()
          Return
       ElseIf regionalCities.isEmpty Then
          MessageBox.Show("There has to be at least one regional city in the listbox before you can save to config.", "No regional cities added!", MessageBoxButtons.OK, MessageBoxIcon.Error)
-         resetS()
+         resetAfterValidation()
          Return
       ElseIf Not config.regionalCities.isMatch(regionalCities) Then
-         ' The validator thread takes over from here; this branch calls neither resetS nor
-         ' anything else that resets controlsEnabled.
+         ' The validator thread takes over from here; this branch calls neither
+         ' resetAfterValidation nor anything else that resets controlsEnabled.
          statusBarCleanup.Stop()
          validator = New ValidateRegionalClass(regionalCities, Me)
          validator.StartThread()
@@ -81,7 +81,7 @@ Partial Public Class ConfigWindow
          ProgressBar1.Step = 7 * (regionalCities.last + 1)
          ProgressBar1.PerformStep()
          MessageBox.Show("All regional info successfully verified!", "Verification success", MessageBoxButtons.OK, MessageBoxIcon.Information)
-         resetS()
+         resetAfterValidation()
       End If
 
    End Sub
@@ -163,15 +163,15 @@ Partial Public Class ConfigWindow
    End Function
    Private Sub notBox_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles notBox.DoubleClick
       If notBox.SelectedItem IsNot Nothing Then
-         Dim sI As SegmentInfo = grabSegment(currentProfile.RemovedSegments, notBox), value As Boolean = True
+         Dim sI As SegmentInfo = grabSegment(currentProfile.RemovedSegments, notBox), confirmed As Boolean = True
          If config.extraHelp AndAlso Not infoLU AndAlso sI.key = "LU" Then
-            value = (MessageBox.Show("The Local Update will only show when the National Weather Service has issued a short term forecast for your area. Sometimes this short term forecast is lengthy, and consequently, the Local Update takes more than one screen. Because of this, the duration for the Local Update when set is the duration for EACH screen, and NOT the TOTAL duration. This introduces a large amount of randomness into the total duration time of the Local Forecast. Are you sure you want to add the Local Update to this flavor?", _
+            confirmed = (MessageBox.Show("The Local Update will only show when the National Weather Service has issued a short term forecast for your area. Sometimes this short term forecast is lengthy, and consequently, the Local Update takes more than one screen. Because of this, the duration for the Local Update when set is the duration for EACH screen, and NOT the TOTAL duration. This introduces a large amount of randomness into the total duration time of the Local Forecast. Are you sure you want to add the Local Update to this flavor?", _
                "Local Update description", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.Yes)
             ' The flag is set only when the user accepts, so declining shows the warning again
             ' next time.
-            infoLU = value
+            infoLU = confirmed
          End If
-         If value Then
+         If confirmed Then
             currentProfile.RemovedSegments.remove(notBox.SelectedIndex)
             currentProfile.Segments.add(sI)
             disableSegControls(True)
@@ -204,25 +204,25 @@ Partial Public Class ConfigWindow
 
    Private Sub pMoveUp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pMoveUp.Click
       If segBox.SelectedItem IsNot Nothing Then
-         Dim newTop As Integer = segBox.SelectedIndex
-         newTop -= 1
-         If newTop >= 0 Then
+         Dim newIndex As Integer = segBox.SelectedIndex
+         newIndex -= 1
+         If newIndex >= 0 Then
             currentProfile.Segments.moveUp(segBox.SelectedIndex)
             segBoxUpdate()
             ' segBoxUpdate clears the list and the selection with it. Setting the index again runs
             ' segBox_SelectedIndexChanged, which re-enables the segment controls.
-            segBox.SelectedIndex = newTop
+            segBox.SelectedIndex = newIndex
          End If
       End If
    End Sub
    Private Sub pMoveDown_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pMoveDown.Click
       If segBox.SelectedItem IsNot Nothing Then
-         Dim newTop As Integer = segBox.SelectedIndex
-         newTop += 1
-         If newTop <= currentProfile.Segments.last Then
+         Dim newIndex As Integer = segBox.SelectedIndex
+         newIndex += 1
+         If newIndex <= currentProfile.Segments.last Then
             currentProfile.Segments.moveDown(segBox.SelectedIndex)
             segBoxUpdate()
-            segBox.SelectedIndex = newTop
+            segBox.SelectedIndex = newIndex
          End If
       End If
    End Sub
@@ -306,10 +306,10 @@ Partial Public Class ConfigWindow
       Dim nP As Profile
       If currentProfile Is Nothing Then
          nP = New Profile(newName)
-         nP.populateProfiles()
+         nP.populateDefaultSegments()
       Else
          ' A new flavor copies the current one, including its unsaved edits. Only when nothing is
-         ' selected does it start from populateProfiles.
+         ' selected does it start from populateDefaultSegments.
          nP = CType(currentProfile.Clone, Profile)
          nP.Name = newName
       End If
@@ -448,12 +448,12 @@ Partial Public Class ConfigWindow
 
    Private Function getSongs() As Song()
       ' With no selection the array is empty and its upper bound is -1.
-      Dim ao(songList.SelectedItems.Count - 1) As Song
-      For i As Integer = 0 To ao.GetUpperBound(0)
+      Dim selected(songList.SelectedItems.Count - 1) As Song
+      For i As Integer = 0 To selected.GetUpperBound(0)
          ' Songs are looked up by the list text, which refreshSonglist fills with each filename.
-         ao(i) = DirectCast(songsAndProfiles.seasonSongs(selectedSeason).songs.find(New Song(CStr(songList.SelectedItems(i)))), Song)
+         selected(i) = DirectCast(songsAndProfiles.seasonSongs(selectedSeason).songs.find(New Song(CStr(songList.SelectedItems(i)))), Song)
       Next
-      Return ao
+      Return selected
    End Function
    Private Sub saveSong_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles saveSong.Click
       Dim selectedSongs() As Song = getSongs()
@@ -472,16 +472,16 @@ Partial Public Class ConfigWindow
       End If
    End Sub
    Private Sub remSong_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles remSong.Click
-      Dim selectedSong() As Song = getSongs()
-      If selectedSong.GetUpperBound(0) > 0 Then
+      Dim selectedSongs() As Song = getSongs()
+      If selectedSongs.GetUpperBound(0) > 0 Then
          If MessageBox.Show("You have multiple songs selected. They will ALL be deleted! Are you sure?", "Multiple songs selected", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.Yes Then
-            For i As Integer = 0 To selectedSong.GetUpperBound(0)
-               songsAndProfiles.seasonSongs(selectedSeason).songs.remove(selectedSong(i))
+            For i As Integer = 0 To selectedSongs.GetUpperBound(0)
+               songsAndProfiles.seasonSongs(selectedSeason).songs.remove(selectedSongs(i))
             Next
             refreshSonglist()
          End If
-      ElseIf MessageBox.Show("Are you sure you want to remove " & selectedSong(0).filename & " from this season's songlist?", "Remove song", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-         songsAndProfiles.seasonSongs(selectedSeason).songs.remove(selectedSong(0))
+      ElseIf MessageBox.Show("Are you sure you want to remove " & selectedSongs(0).filename & " from this season's songlist?", "Remove song", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+         songsAndProfiles.seasonSongs(selectedSeason).songs.remove(selectedSongs(0))
          refreshSonglist()
       End If
    End Sub

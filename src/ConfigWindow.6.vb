@@ -95,15 +95,15 @@ Partial Public Class ConfigWindow
 #Region " Radar handling "
 
     Private Sub radarChoose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radarChoose.Click
-        Dim x As WS4000.RegionalMap = New WS4000.RegionalMap(True)
-        x.setBackground(radar.latestRadar)
-        x.Text = "Choose your local radar area"
-        x.ShowDialog(Me)
+        Dim mapDialog As WS4000.RegionalMap = New WS4000.RegionalMap(True)
+        mapDialog.setBackground(radar.latestRadar)
+        mapDialog.Text = "Choose your local radar area"
+        mapDialog.ShowDialog(Me)
         ' X of -1 means nothing was picked. Saving is then disabled, so only a completed pick
         ' reaches rSave.
-        If x.X <> -1 Then
-            Me.radarX = x.X
-            Me.radarY = x.Y
+        If mapDialog.X <> -1 Then
+            Me.radarX = mapDialog.X
+            Me.radarY = mapDialog.Y
             Me.rSaveBox.Enabled = True
             Me.four.Enabled = True
         Else
@@ -181,27 +181,27 @@ Partial Public Class ConfigWindow
     ''' Storing the dialog's links in WithEvents fields hooks the Click handlers below to them.
     ''' </summary>
     Private Sub XpLink1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles XpLink1.Click
-        Dim x As New NETXP.Forms.About
-        Me.updateLink = x.LookForUpdatesLink
-        Me.dlLink = x.OrderOnlineLink
-        Me.infoLink = x.ProdInfoLink
-        x.AppName.Text = "WeatherSTAR 4000 Emulator"
-        x.AppDesc.Text = "An emulator of the WeatherSTAR 4000 built on the dotnet language platform."
-        x.BigTitle.Text = "About the WeatherSTAR 4000 emulator"
-        x.Company.Text = "FenviVel"
-        x.CopyrightLabel.Text = "WeatherSTAR is © The Weather Channel."
+        Dim aboutDialog As New NETXP.Forms.About
+        Me.updateLink = aboutDialog.LookForUpdatesLink
+        Me.dlLink = aboutDialog.OrderOnlineLink
+        Me.infoLink = aboutDialog.ProdInfoLink
+        aboutDialog.AppName.Text = "WeatherSTAR 4000 Emulator"
+        aboutDialog.AppDesc.Text = "An emulator of the WeatherSTAR 4000 built on the dotnet language platform."
+        aboutDialog.BigTitle.Text = "About the WeatherSTAR 4000 emulator"
+        aboutDialog.Company.Text = "FenviVel"
+        aboutDialog.CopyrightLabel.Text = "WeatherSTAR is © The Weather Channel."
         If Startup.publicVersion Then
-            x.ProdEdition.Text = "Public beta edition"
+            aboutDialog.ProdEdition.Text = "Public beta edition"
         Else
-            x.ProdEdition.Text = "Closed beta edition"
+            aboutDialog.ProdEdition.Text = "Closed beta edition"
         End If
-        x.LicTo.Visible = False
-        x.LicToLabel.Visible = False
-        x.ProdVer.Text = Startup.getVersion()
-        x.OrderOnlineLink.Text = "Download Online"
-        x.SerialNo.Visible = False
-        x.StartPosition = FormStartPosition.CenterParent
-        x.ShowDialog(Me)
+        aboutDialog.LicTo.Visible = False
+        aboutDialog.LicToLabel.Visible = False
+        aboutDialog.ProdVer.Text = Startup.getVersion()
+        aboutDialog.OrderOnlineLink.Text = "Download Online"
+        aboutDialog.SerialNo.Visible = False
+        aboutDialog.StartPosition = FormStartPosition.CenterParent
+        aboutDialog.ShowDialog(Me)
     End Sub
 
     Private Sub notifyBalloon_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles notifyBalloon.DoubleClick
@@ -254,10 +254,10 @@ Partial Public Class ConfigWindow
 #Region " General settings "
 
     Private Sub updateLink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles updateLink.Click
-        Dim curVer As String = Startup.latestVersion()
+        Dim latestVer As String = Startup.latestVersion()
         ' Versions are compared as exact strings; any difference counts as an update.
-        If curVer <> Startup.getVersion() Then
-            MessageBox.Show("There is a new verison of the WeatherSTAR emulator available, version " & curVer & ". Your version is " & Startup.getVersion() & ". Please go to www.fenvivel.example to view the latest information.", "New version available", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        If latestVer <> Startup.getVersion() Then
+            MessageBox.Show("There is a new verison of the WeatherSTAR emulator available, version " & latestVer & ". Your version is " & Startup.getVersion() & ". Please go to www.fenvivel.example to view the latest information.", "New version available", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Else
             MessageBox.Show("Your version of the WeatherSTAR emulator appears to be up to date.", "Version up to date", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
@@ -278,19 +278,19 @@ Partial Public Class ConfigWindow
 #End Region
 
     Private Sub btnLogo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLogo.Click
-        Dim xyz As New OpenFileDialog
-        xyz.Filter = "Image files (*.bmp, *.jpg, *.gif)|*.bmp;*.jpg;*.gif"
-        xyz.ShowDialog()
+        Dim fileDialog As New OpenFileDialog
+        fileDialog.Filter = "Image files (*.bmp, *.jpg, *.gif)|*.bmp;*.jpg;*.gif"
+        fileDialog.ShowDialog()
         ' Cancelling the dialog leaves FileName empty, so the logo is left unchanged.
-        If xyz.FileName <> String.Empty Then
+        If fileDialog.FileName <> String.Empty Then
             Try
-                Dim fi As New System.IO.FileInfo(xyz.FileName)
+                Dim fi As New System.IO.FileInfo(fileDialog.FileName)
                 ' The size limit of 1,024,000 bytes is checked before the image is decoded.
                 If fi.Length > 1024000 Then
                     MessageBox.Show("Image file is too big. Please choose a smaller sized (in bytes) image file", "File too big", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Return
                 End If
-                Dim newImg As Image = Image.FromFile(xyz.FileName)
+                Dim newImg As Image = Image.FromFile(fileDialog.FileName)
                 ' Both limits apply: 138x110 or 139x109 is rejected.
                 If newImg.Width <= 138 AndAlso newImg.Height <= 109 Then
                     Startup.config.logo = newImg
@@ -315,13 +315,13 @@ Partial Public Class ConfigWindow
 
 #Region " Post-load item runs "
     ''' <summary>
-    ''' Paint is used as the first moment the window is on screen. loading is cleared before
-    ''' runEmulator, so later repaints, including any raised while the emulator starts, never start
-    ''' it a second time.
+    ''' Paint is used as the first moment the window is on screen. firstPaintPending is cleared
+    ''' before runEmulator, so later repaints, including any raised while the emulator starts,
+    ''' never start it a second time.
     ''' </summary>
     Private Sub ConfigWindow_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
-        If Me.loading Then
-            Me.loading = False
+        If Me.firstPaintPending Then
+            Me.firstPaintPending = False
             If Startup.config.runOnStartup = True Then
                 runEmulator()
             End If

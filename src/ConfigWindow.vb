@@ -163,7 +163,7 @@ Partial Public Class ConfigWindow
     ''' this is already False while InitializeComponent builds the controls and raises any events
     ''' they fire.
     ''' </summary>
-    Private loading As Boolean = False
+    Private firstPaintPending As Boolean = False
     Private previewSong As SoundFile
 
 #End Region

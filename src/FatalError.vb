@@ -71,8 +71,7 @@ ByVal dwDuration As Integer) As Integer
     Private Sub doBeep()
         Dim i As Integer = 1
         While i <= 9
-            Dim success As Integer
-            success = DeclareBeep(1800, 60)
+            DeclareBeep(1800, 60)
             System.Threading.Thread.Sleep(125)
             i += 1
         End While

@@ -34,9 +34,7 @@ Public Class InputWindow
         ' The name must start with a letter, then use letters, digits, underscores or spaces, and
         ' not end in a space. "A" passes, "1a" and "Ab " fail. MaxLength caps input at 10.
         Dim test As New System.Text.RegularExpressions.Regex("^[A-Za-z](?:\w| )*?(?<! )$")
-        Dim m As System.Text.RegularExpressions.Match
-        m = test.Match(userInput.Text)
-        If m.Success Then
+        If test.Match(userInput.Text).Success Then
             inputString = userInput.Text
             Me.Close()
         Else

@@ -16,9 +16,9 @@ Option Strict On
     Public Sub New()
         profiles = New ObjCollection(30)
         Dim p As New Profile("Default")
-        ' Default is filled by its own populateProfiles call, unlike the hand-built rundowns
+        ' Default is filled by its own populateDefaultSegments call, unlike the hand-built rundowns
         ' below.
-        p.populateProfiles()
+        p.populateDefaultSegments()
         profiles.add(p)
         addPreloadedFlavors()
         ' Music starts switched off until the user turns it on.

@@ -20,7 +20,7 @@ Imports System.ComponentModel
 		_name = name
 	End Sub
 
-	Public Sub populateProfiles()
+	Public Sub populateDefaultSegments()
 		' These two start in the removed list, ready to be added back.
 		_removedSegments.add(New SegmentInfo("Local Update", "LU", 10000))
 		_removedSegments.add(New SegmentInfo("Current Radar", "CR", 10000))
