@@ -252,8 +252,8 @@
         Get
             Return _state
         End Get
-        Set(ByVal newName As String)
-            _state = newName
+        Set(ByVal newState As String)
+            _state = newState
         End Set
     End Property
 

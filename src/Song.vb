@@ -43,8 +43,7 @@ Imports System.IO
     ''' Shadows Object.MemberwiseClone with a copy made through the constructor.
     ''' </summary>
     Private Function MemberwiseClone() As Object
-        Dim song As New Song(_file, _profile)
-        Return song
+        Return New Song(_file, _profile)
     End Function
 End Class
 #End Region

@@ -50,7 +50,6 @@ Module Startup
         ' Visual styles must be enabled before any window is created.
         Application.EnableVisualStyles()
         Application.DoEvents()
-        Dim e As AstException
         Dim loadResult As String
 
         'Check if the emulator is being run by a renamed process; if so, don't run it
@@ -66,8 +65,7 @@ Module Startup
             Try
                 getTimeZone()
             Catch ex As AstException
-                e = ex
-                MessageBox.Show(e.Message, "Not supported", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(ex.Message, "Not supported", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End Try
         End If
@@ -189,13 +187,11 @@ Module Startup
     End Function
     Public Function currentColorDepth() As Integer
         Dim desktopHDC As Integer
-        Dim currentColorDepthVar As Integer
         desktopHDC = GetWindowDC(GetDesktopWindow)
         ' GDI index 12 is BITSPIXEL, the desktop's bits per pixel. The DC is released afterwards
         ' so each check leaves no GDI handle behind.
-        currentColorDepthVar = GetDeviceCaps(desktopHDC, 12)
+        currentColorDepth = GetDeviceCaps(desktopHDC, 12)
         ReleaseDC(GetDesktopWindow, desktopHDC)
-        currentColorDepth = currentColorDepthVar
     End Function
     'This handles a config read error by creating a new config and thus effectively resetting
     'everything to the default state
@@ -452,7 +448,7 @@ Module Startup
                         Return songsAndProfiles.profiles.find(New Profile("Default"))
                     Else
                         Dim toReturn As New Profile
-                        toReturn.populateProfiles()
+                        toReturn.populateDefaultSegments()
                         Return toReturn
                     End If
                 Else
@@ -486,16 +482,16 @@ Module Startup
                 backgroundRegional = New Bitmap(width, height)
                 Dim br As Graphics = Graphics.FromImage(backgroundRegional)
                 ' config.regionalMap must be set before the first call, or drawing it fails.
-                Dim br4 As Image = config.regionalMap
+                Dim mapImg As Image = config.regionalMap
 
                 Dim topBar As Image = getImage("topbar.jpg")
                 'Draw our topbar background
-                br.DrawImage(br4, New Rectangle(0, 115, width, 390), New Rectangle(0, 0, br4.Width, br4.Height), GraphicsUnit.Pixel)
+                br.DrawImage(mapImg, New Rectangle(0, 115, width, 390), New Rectangle(0, 0, mapImg.Width, mapImg.Height), GraphicsUnit.Pixel)
                 br.DrawImage(topBar, New Rectangle(0, 0, width, 115), New Rectangle(0, 0, topBar.Width, topBar.Height), GraphicsUnit.Pixel)
 
                 'Dispose because we don't need these objects anymore, and set them to nothing for garbage collection
                 br.Dispose()
-                br4 = Nothing
+                mapImg = Nothing
                 topBar = Nothing
             End If
             'When someone calls for a BackgroundBox, a copy constructor is called
@@ -509,7 +505,6 @@ Module Startup
         'Get a temporary Bitmap to draw on
         Dim bmp As New Bitmap(box.Width, box.Height)
         'Now draw our background box on that Bitmap surface
-        Dim bt As New Bitmap(box.Width, box.Height)
         Dim g As Graphics = Graphics.FromImage(bmp)
         ' The source rectangle starts at the box's own location, so the box shows the matching
         ' piece of the full background and blends in over it. For example, a 100x40 box at
@@ -628,7 +623,7 @@ Module Startup
         Dim Mar As DateTime = New Date(Now.Year, 3, 30, 0, 0, 0)
         Dim June As DateTime = New Date(Now.Year, 6, 20, 0, 0, 0)
         Dim Sept As DateTime = New Date(Now.Year, 9, 20, 0, 0, 0)
-        Dim Nov As DateTime = New Date(Now.Year, 12, 1, 0, 0, 0)
+        Dim DecFirst As DateTime = New Date(Now.Year, 12, 1, 0, 0, 0)
 
         If (Now > December OrElse Now < Mar) Then
             Return 0
@@ -636,7 +631,7 @@ Module Startup
             Return 1
         ElseIf (Now > June AndAlso Now < Sept) Then
             Return 2
-        ElseIf (Now > Sept AndAlso Now < Nov) Then
+        ElseIf (Now > Sept AndAlso Now < DecFirst) Then
             Return 3
         Else
             Return 4

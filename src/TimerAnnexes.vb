@@ -27,7 +27,7 @@ Public Class MyTimer
     Private timerThread As New Threading.Thread(AddressOf timerTicker)
     Private _interval As Integer = 250
     Private stopwatch As New Org.Mentalis.Utilities.StopWatch
-    Private _sleepInt As Object = config.travelTimerSleepInterval
+    Private _sleepInt As Integer = config.travelTimerSleepInterval
     Public Sub New()
         ' A sleep below 1 turns the wait into a yielding spin loop, so the thread runs below
         ' normal priority.

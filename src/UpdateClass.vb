@@ -20,11 +20,11 @@ Public NotInheritable Class UpdateClass
             Config.playSong = songsAndProfiles.seasonSongs(currentSeason).getNext
         End If
 
-        Dim temp As Profile = chosenProfile()
+        Dim prof As Profile = chosenProfile()
         Dim x As Integer
         ' cover all segments. be prepared for anything
 
-        Dim maxProgressBar As Integer = getMax(temp)
+        Dim maxProgressBar As Integer = getMax(prof)
 
 
         ' getMax must count the same steps this method takes, or the bar will not end at its
@@ -42,12 +42,12 @@ Public NotInheritable Class UpdateClass
                 updateCC_City(Config.ccBackupCity)
             End If
 
-            Dim tempString As String
+            Dim segKey As String
             Dim segIndex As Integer
-            For segIndex = 0 To temp.Segments.last
+            For segIndex = 0 To prof.Segments.last
 
-                tempString = DirectCast(temp.Segments.getObj(segIndex), SegmentInfo).key
-                If tempString = "LO" Then
+                segKey = DirectCast(prof.Segments.getObj(segIndex), SegmentInfo).key
+                If segKey = "LO" Then
                     updateStatus("Verifying observation cities have up to date reports...")
 
                     For x = 0 To Config.obsCities.last
@@ -64,7 +64,7 @@ Public NotInheritable Class UpdateClass
                         stepBar(1)
                     Next x
 
-                ElseIf tempString = "RO" Then
+                ElseIf segKey = "RO" Then
                     updateStatus("Verifying regional cities have up to date reports...")
 
                     For x = 0 To Config.regionalCities.last
@@ -86,7 +86,7 @@ Public NotInheritable Class UpdateClass
                         End If
                     Next x
 
-                ElseIf tempString = "LU" Then
+                ElseIf segKey = "LU" Then
                     updateStatus("Checking for a local update...")
                     ' Rebuilt when absent, flagged for recheck, or forced.
                     If Config.localUpdate Is Nothing OrElse Config.localUpdate.shouldReCheck OrElse forceUpdate Then
@@ -95,7 +95,7 @@ Public NotInheritable Class UpdateClass
                     End If
                     stepBar(1)
 
-                ElseIf tempString = "36" Then
+                ElseIf segKey = "36" Then
 
                     updateStatus("Checking if home zone forecast is current...")
 
@@ -104,15 +104,15 @@ Public NotInheritable Class UpdateClass
                         Config.homeCity.Forecast.update()
                     End If
                     stepBar(1)
-                ElseIf tempString = "EF" Then
+                ElseIf segKey = "EF" Then
                     updateStatus("Attempting to generate extended forecast...")
                     ' Both failure branches only show a message and still step once, so later
                     ' segments still run.
                     If Not Config.homeCity.Forecast.badData Then
                         Try
                             Config.homeCity.Forecast.extendedForecast()
-                        Catch z As ForecastException
-                            showMsgBox("There was a problem obtaining the extended forecast for your area. The extended forecast will be unavailable. Details are:" & vbNewLine & z.Message, "Extended forecast failure", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Catch ex As ForecastException
+                            showMsgBox("There was a problem obtaining the extended forecast for your area. The extended forecast will be unavailable. Details are:" & vbNewLine & ex.Message, "Extended forecast failure", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
                     Else
                         showMsgBox("The forecast data that has been downloaded from the National Weather Service is either out of date or corrupt. As a result, the 36 hour and Extended forecasts will be unavailable.", "Corrupt data", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -120,7 +120,7 @@ Public NotInheritable Class UpdateClass
 
                     End If
                     stepBar(1)
-                ElseIf tempString = "AL" Then
+                ElseIf segKey = "AL" Then
 
                     updateStatus("Ensuring that almanac data is up to date...")
 
@@ -139,7 +139,7 @@ Public NotInheritable Class UpdateClass
                         stepBar(6)
                     End If
 
-                ElseIf tempString = "TF" Then
+                ElseIf segKey = "TF" Then
                     ' cover travel cities
 
                     updateStatus("Checking if Travel City forecasts are all up to date...")
@@ -152,7 +152,7 @@ Public NotInheritable Class UpdateClass
 
                     Next x
 
-                ElseIf tempString = "RF" Then
+                ElseIf segKey = "RF" Then
                     ' cover regional cities forecast
                     updateStatus("Checking if Regional Cities forecasts are all up to date...")
 
@@ -167,7 +167,7 @@ Public NotInheritable Class UpdateClass
                         End If
                         stepBar(1)
                     Next x
-                ElseIf tempString = "LR" Then
+                ElseIf segKey = "LR" Then
                     ' cover local radar
                     updateStatus("Checking if Local Radar is up to date")
                     If Config.localRadar Is Nothing OrElse Not Config.localRadar.isCurrent OrElse forceUpdate Then
@@ -175,7 +175,7 @@ Public NotInheritable Class UpdateClass
                         Config.localRadar = New RadarData(Config.radarStation, Me)
                     End If
                     stepBar(1)
-                ElseIf tempString = "CR" Then
+                ElseIf segKey = "CR" Then
 
                     updateStatus("Checking if Current Radar is up to date")
                     If Config.currentRadar Is Nothing OrElse Not Config.currentRadar.isCurrent OrElse forceUpdate Then
@@ -201,30 +201,30 @@ Public NotInheritable Class UpdateClass
     Private Function getMax(ByVal prof As Profile) As Integer
         Dim max As Integer = 7
         Dim x As Integer
-        Dim tempString As String
+        Dim segKey As String
 
         For x = 0 To prof.Segments.last
-            tempString = DirectCast(prof.Segments.getObj(x), SegmentInfo).key
-            If tempString = "LO" Then
+            segKey = DirectCast(prof.Segments.getObj(x), SegmentInfo).key
+            If segKey = "LO" Then
                 max += Config.obsCities.last + 1
-            ElseIf tempString = "RO" Then
+            ElseIf segKey = "RO" Then
                 max += (Config.regionalCities.last + 1) * 7
 
-            ElseIf tempString = "LU" Then
+            ElseIf segKey = "LU" Then
                 max += 1
-            ElseIf tempString = "36" Then
+            ElseIf segKey = "36" Then
                 max += 1
-            ElseIf tempString = "EF" Then
+            ElseIf segKey = "EF" Then
                 max += 1
-            ElseIf tempString = "AL" Then
+            ElseIf segKey = "AL" Then
                 max += 7
-            ElseIf tempString = "TF" Then
+            ElseIf segKey = "TF" Then
                 max += Config.travelCities.last + 1
-            ElseIf tempString = "RF" Then
+            ElseIf segKey = "RF" Then
                 max += Config.regionalCities.last + 1
-            ElseIf tempString = "LR" Then
+            ElseIf segKey = "LR" Then
                 max += 1
-            ElseIf tempString = "CR" Then
+            ElseIf segKey = "CR" Then
                 max += 1
             End If
 

@@ -17,13 +17,13 @@ Public MustInherit Partial Class CityValidateClass
     ''' "Observation" and "Travel" trigger any checks; any other value still steps the bar and
     ''' copies the list.
     ''' </summary>
-    Protected Function validateCities(ByRef cities As CityCollection, ByRef configCities As CityCollection, ByVal cityN As String) As Boolean
+    Protected Function validateCities(ByRef cities As CityCollection, ByRef configCities As CityCollection, ByVal cityType As String) As Boolean
         Dim i As Integer
 
         Dim array(1) As Object
         array(0) = "statusmsg"
 
-        array(1) = "Verifying " + cityN + " cities, please wait..."
+        array(1) = "Verifying " + cityType + " cities, please wait..."
         Me.invokeMethod(array)
 
         Try
@@ -35,7 +35,7 @@ Public MustInherit Partial Class CityValidateClass
                     ' This pause runs once per city, so the 24 default travel cities spend at
                     ' least 4.8 seconds here.
                     System.Threading.Thread.Sleep(200)
-                    Select Case cityN
+                    Select Case cityType
                         Case "Regional"
                             updateStatus("Checking weather report data for " + cities.getCity(i).listBoxText + "...")
                             'Update the city's observation sites
@@ -69,17 +69,17 @@ Public MustInherit Partial Class CityValidateClass
                 ' The config list is replaced only after every city passes, so any failure leaves
                 ' the saved cities unchanged.
                 configCities.setEqual(cities)
-            Catch e1 As InvalidStationException
+            Catch ex As InvalidStationException
                 showError("The ID for the city " + cities.getCity(i).Name + " is not valid. Please recheck the ID and then try again.")
 
                 Return False
-            Catch z As ForecastException
+            Catch ex As ForecastException
                 showError("The zone you entered for the city " + cities.getCity(i).Name + " is not valid.")
                 Return False
-            Catch w3 As AstException
+            Catch ex As AstException
                 ' These are exact string matches on the exception text. Any other message is
                 ' rethrown.
-                Select Case w3.Message
+                Select Case ex.Message
                     Case "Invalid location specified."
                         showError("The city and state combination you entered for the city " & cities.getCity(i).Name & " was not found in the US Naval Astronomical database. Please ensure the combination is accurate.")
                         Return False
@@ -87,11 +87,11 @@ Public MustInherit Partial Class CityValidateClass
                         showError("The US Naval astronomical database is not responding. This is either a problem with their server or your internet connection.")
                         Return False
                     Case Else
-                        Throw w3
+                        Throw ex
                 End Select
             End Try
-        Catch w As System.Net.WebException
-            MessageBox.Show(w.Message, "Connection error!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Catch ex As System.Net.WebException
+            MessageBox.Show(ex.Message, "Connection error!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
 
